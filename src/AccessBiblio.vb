@@ -25,9 +25,9 @@ Partial Public Class AccessBiblio
         Dim fileARRAY() As String = System.IO.Directory.GetFileSystemEntries(UserFolder & "\Bibliotheque")
         Dim tempFIL As String
         For Each TempOBJ As String In fileARRAY
-            ' Removes the library path, then the backslash, leaving only the entry name.
+            ' Removes the library path, then the separator, leaving only the entry name.
             tempFIL = Mid(TempOBJ, Len(UserFolder & "\Bibliotheque") + 1)
-            tempFIL = Replace(tempFIL, "\", "")
+            tempFIL = Replace(Replace(tempFIL, "\", ""), "/", "")
             If System.IO.File.Exists(TempOBJ) Then
             Else
                 Me.ListeFolder.Items.Add(tempFIL)
@@ -41,6 +41,29 @@ Partial Public Class AccessBiblio
 
     Private Sub ListeFolder_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListeFolder.SelectedIndexChanged
         Call ListeImages(Me.ListeFolder.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the pictures of Panel_Images with those of Bibliotheque\folder, four a row. Each
+    ''' PictureBox holds its picture's full path in Tag, and a click hands it to AddElementBlocTemp.
+    ''' </summary>
+    Private Sub ListeImages(ByVal folder As String)
+        Me.Panel_Images.Controls.Clear()
+        Dim n As Integer = 0
+        For Each fichier As String In System.IO.Directory.GetFiles(UserFolder & "\Bibliotheque\" & folder)
+            If isImage(fichier) Then
+                Dim pic As New PictureBox
+                pic.SizeMode = PictureBoxSizeMode.Zoom
+                pic.Size = New Size(90, 90)
+                pic.Location = New Point(4 + (n Mod 4) * 98, 4 + (n \ 4) * 98)
+                pic.Image = Image.FromFile(fichier.Replace("\", "/"))
+                pic.Tag = fichier
+                pic.Cursor = Cursors.Hand
+                AddHandler pic.Click, AddressOf FormGen.AddElementBlocTemp
+                Me.Panel_Images.Controls.Add(pic)
+                n += 1
+            End If
+        Next
     End Sub
 
     Private Sub NumericPourcent_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericPourcent.ValueChanged

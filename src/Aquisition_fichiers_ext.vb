@@ -238,7 +238,7 @@ Module Aquisition_fichiers_ext
     End Sub
 
     Public Sub SimplifieImageByCopie(ByVal imageOrigine As String, ByVal imageDestination As String)
-        Dim myImage As Image = Image.FromFile(imageOrigine)
+        Dim myImage As Image = Image.FromFile(imageOrigine.Replace("\", "/"))
         Dim borne As Integer = 3000
 
         ' Only an image with a side above 3000 is resized and re-encoded as JPEG at quality 80.
@@ -276,7 +276,7 @@ Module Aquisition_fichiers_ext
             parameter.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 80L)
 
             ImageCodecInfo = GetEncoderInfo("image/jpeg")
-            Mybmp.Save(imageDestination, ImageCodecInfo, parameter)
+            Mybmp.Save(imageDestination.Replace("\", "/"), ImageCodecInfo, parameter)
             Mybmp.Dispose()
         Else
             Try

@@ -179,7 +179,7 @@ Public Class Cbloc
         ' frame is drawn.
         Dim fic As String = WriteUserFolder.UserFolder & "\Files\" & _data
         If System.IO.File.Exists(fic) Then
-            g.DrawImage(Image.FromFile(fic), rect)
+            g.DrawImage(Image.FromFile(fic.Replace("\", "/")), rect)
         Else
             g.DrawRectangle(p, rect) '  draw the arbitrary rect 
         End If

@@ -345,7 +345,7 @@ Public Class FormImportDxf
 
         Dim name As String = UserFolder & "\decompress" & "\render_dxf.png"
         ' Overwritten on every call. BtnInstamap_Click reads this same path.
-        rendu.Save(name)
+        rendu.Save(name.Replace("\", "/"))
         Dim rendu2 As Image = rendu
         ' The preview gets a copy of the bitmap, not the one just saved.
         PictureOverview.Image = rendu2.Clone

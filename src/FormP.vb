@@ -242,7 +242,7 @@ Public Class FormP
 
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
             gr.DrawEllipse(New Pen(Color.Black, 2), rects)
-            Dim img As Image = Image.FromFile(Application.StartupPath & "\DataImg\edit.png")
+            Dim img As Image = Image.FromFile((Application.StartupPath & "\DataImg\edit.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 9, rects.Y + 7, img.Width, img.Height)
             ra = (AngleTotal - 25) * radians
             edit.X = Math.Cos(ra) * rad + menuBlocs.X
@@ -255,7 +255,7 @@ Public Class FormP
 
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
             gr.DrawEllipse(New Pen(Color.Black, 2), rects)
-            img = Image.FromFile(Application.StartupPath & "\DataImg\Move.png")
+            img = Image.FromFile((Application.StartupPath & "\DataImg\Move.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 7, rects.Y + 7, img.Width, img.Height)
 
             ra = (AngleTotal - 50) * radians
@@ -269,7 +269,7 @@ Public Class FormP
 
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
             gr.DrawEllipse(New Pen(Color.Black, 2), rects)
-            img = Image.FromFile(Application.StartupPath & "\DataImg\cancel.png")
+            img = Image.FromFile((Application.StartupPath & "\DataImg\cancel.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 8, rects.Y + 8, img.Width, img.Height)
         End If
     End Sub
@@ -285,7 +285,7 @@ Public Class FormP
         TempBlocs = New Cbloc(1)
         TempBlocs.data = WriteUserFolder.nomFichier(pathfile)
         WriteUserFolder.CopieFileExecuteOne(pathfile, WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data)
-        TempimgDATA = Image.FromFile(WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data)
+        TempimgDATA = Image.FromFile((WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data).Replace("\", "/"))
         TempBlocs.X = CInt((TempimgDATA.Width / 2) * -1)
         TempBlocs.Y = CInt((TempimgDATA.Height / 2) * -1)
         TempBlocs.Width = TempimgDATA.Width * (WriteUserFolder.SizePourcent / 100)
@@ -301,7 +301,7 @@ Public Class FormP
         TempBlocs.data = WriteUserFolder.nomFichier(pathfile)
         WriteUserFolder.CopieFileExecuteOne(pathfile, WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data)
         ' This local shadows the TempimgDATA field, so the field keeps its previous image.
-        Dim TempimgDATA As Image = Image.FromFile(WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data)
+        Dim TempimgDATA As Image = Image.FromFile((WriteUserFolder.UserFolder & "\Files\" & TempBlocs.data).Replace("\", "/"))
         TempBlocs.X = (TempimgDATA.Width / 2) * -1
         TempBlocs.Y = (TempimgDATA.Height / 2) * -1
         TempBlocs.Width = TempimgDATA.Width
@@ -549,7 +549,7 @@ Public Class FormP
         If cheminFile <> "" Then ' une fois le fichier obtenu
             sauvegardePlan(BaseBlocs, WriteUserFolder.UserFolder & "\Files\seldevik.xml", origine, zoom, backgroundcolor)
             ' TempRender must already hold a render at this point.
-            TempRender.dataFile.Save(WriteUserFolder.UserFolder & "\Files\overviewseldevik.jpg")
+            TempRender.dataFile.Save((WriteUserFolder.UserFolder & "\Files\overviewseldevik.jpg").Replace("\", "/"))
             ' Every file in Files, including the XML and overview written just above, goes into
             ' the package.
             Dim ar As ArrayList = WriteUserFolder.listerFichiers()
@@ -669,7 +669,7 @@ Public Class FormP
                 menuBlocs.data = WriteUserFolder.nomFichier(pathfile)
                 WriteUserFolder.CopieFileExecuteOne(pathfile, WriteUserFolder.UserFolder & "\Files\" & menuBlocs.data)
             End If
-            Dim imgTitle As Image = Image.FromFile(WriteUserFolder.UserFolder & "\Files\" & menuBlocs.data)
+            Dim imgTitle As Image = Image.FromFile((WriteUserFolder.UserFolder & "\Files\" & menuBlocs.data).Replace("\", "/"))
             menuBlocs.Width = imgTitle.Width
             menuBlocs.Height = imgTitle.Height
         End If
@@ -708,7 +708,7 @@ Public Class FormP
         WriteUserFolder.FormGen.ProgressBarPlan.Value = 1
         WriteUserFolder.FormGen.ProgressBarPlan.Refresh()
         WriteUserFolder.FormGen.deleteListeFond()
-        Dim im As Image = Image.FromFile(WriteUserFolder.UserFolder & "\Files\" & img)
+        Dim im As Image = Image.FromFile((WriteUserFolder.UserFolder & "\Files\" & img).Replace("\", "/"))
         Dim t As Integer = im.Width / 4
         Dim hauteur As Integer = im.Height / 5
         Dim posX As Integer = 0
@@ -760,7 +760,7 @@ Public Class FormP
         graph1.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(0, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
 
         ' The column number and posY make each tile name unique within one split.
-        finalbmp.Save(WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_1_" & posY & ext)
+        finalbmp.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_1_" & posY & ext).Replace("\", "/"))
         Dim Block_Fond_1 As New Cbloc(2)
         Block_Fond_1.data = idstr & "_fondback_1_" & posY & ext
         Block_Fond_1.X = (t * 2 * -1) - posX
@@ -772,7 +772,7 @@ Public Class FormP
         Dim finalbmp2 As New Bitmap(t + imgComple, hauteur + imgComple)
         Dim graph2 As Graphics = Graphics.FromImage(finalbmp2)
         graph2.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
-        finalbmp2.Save(WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_2_" & posY & ext)
+        finalbmp2.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_2_" & posY & ext).Replace("\", "/"))
         Dim Block_Fond_2 As New Cbloc(2)
         Block_Fond_2.data = idstr & "_fondback_2_" & posY & ext
         Block_Fond_2.X = (t) * -1 - posX
@@ -784,7 +784,7 @@ Public Class FormP
         Dim finalbmp3 As New Bitmap(t + imgComple, hauteur + imgComple)
         Dim graph3 As Graphics = Graphics.FromImage(finalbmp3)
         graph3.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t * 2, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
-        finalbmp3.Save(WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_3_" & posY & ext)
+        finalbmp3.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_3_" & posY & ext).Replace("\", "/"))
         Dim Block_Fond_3 As New Cbloc(2)
         Block_Fond_3.data = idstr & "_fondback_3_" & posY & ext
         Block_Fond_3.X = (0) - posX
@@ -796,7 +796,7 @@ Public Class FormP
         Dim finalbmp4 As New Bitmap(t + imgComple, hauteur + imgComple)
         Dim graph4 As Graphics = Graphics.FromImage(finalbmp4)
         graph4.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t * 3, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
-        finalbmp4.Save(WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_4_" & posY & ext)
+        finalbmp4.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_4_" & posY & ext).Replace("\", "/"))
         Dim Block_Fond_4 As New Cbloc(2)
         Block_Fond_4.data = idstr & "_fondback_4_" & posY & ext
         Block_Fond_4.X = (t) - posX

@@ -311,7 +311,7 @@ Module WriteUserFolder
             For Each chaine In System.IO.Directory.GetFileSystemEntries(folder)
 
                 fichier = Mid$(chaine, Len(folder) + 1)
-                fichier = Replace(fichier, "\", "")
+                fichier = Replace(Replace(fichier, "\", ""), "/", "")
 
                 If System.IO.File.Exists(chaine) = True And fichier.IndexOf(".exe") = -1 Then
                     ContentFolder.Add(fichier)
@@ -360,14 +360,14 @@ Module WriteUserFolder
     End Sub
 
     ''' <summary>
-    ''' Returns the part after the last backslash, e.g. "C:\a\plan.xml" gives "plan.xml". A missing
+    ''' Returns the part after the last "\" or "/", e.g. "C:\a\plan.xml" gives "plan.xml". A missing
     ''' file shows a message box and returns an empty string.
     ''' </summary>
     Function nomFichier(ByVal nomcomplet As String) As String
 
         If Dir(nomcomplet, FileAttribute.Normal) <> "" Then
 
-            Dim words = Split(nomcomplet, "\", -1, CompareMethod.Text)
+            Dim words = Split(nomcomplet.Replace("/", "\"), "\", -1, CompareMethod.Text)
             Return words(UBound(words))
         Else
             MsgBox("Le fichier n'existe pas : " & nomcomplet)

@@ -1,0 +1,5 @@
+''' <summary>
+''' One entry of ClieTabOptions.
+''' </summary>
+Public Class FieldOption
+End Class

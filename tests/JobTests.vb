@@ -1,0 +1,107 @@
+Imports System.IO.Compression
+
+Public Class JobTests
+
+    <Fact>
+    Sub Start_CreatesTheUserFolders()
+        Dim f As FormP = NewPlan()
+        For Each d As String In {"Bibliotheque", "Files", "decompress", "Floor", "RenderHTML"}
+            Assert.True(Directory.Exists(WriteUserFolder.UserFolder & "\" & d), d)
+        Next
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\loca.txt"))
+        Assert.Same(f, WriteUserFolder.FormGen)
+    End Sub
+
+    <Fact>
+    Sub ClipArt_EachLeftClickDropsACopyUntilARightClick()
+        Dim f As FormP = NewPlan()
+        Dim b As New AccessBiblio
+        b.Show()
+        Dim dossiers As List(Of String) = b.ListeFolder.Items.Cast(Of String).ToList()
+        dossiers.Sort()
+        Assert.Equal({"Animaux", "Mobilier"}, dossiers)
+        Assert.Equal(2, b.Panel_Images.Controls.Count)
+        Dim pic As PictureBox = b.Panel_Images.Controls(0)
+        Raise(pic, "OnClick", EventArgs.Empty)
+        ClickAt(f, 40, 20)
+        ClickAt(f, -60, -30)
+        ClickAt(f, 0, 0, MouseButtons.Right)
+        Assert.Equal(2, f.BaseBlocs.Count)
+        Assert.Equal(0, f.outil)
+        Assert.Equal(40, f.BaseBlocs(0).X)
+        Assert.True(File.Exists(UserFile(f.BaseBlocs(1).data)))
+        Assert.Equal(Path.GetFileName(pic.Tag), f.BaseBlocs(1).data)
+    End Sub
+
+    <Fact>
+    Sub InsertTitle_ThenEditItsText_PicksTheBannerByLength()
+        Dim f As FormP = NewPlan()
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        Assert.Equal(1, f.BaseBlocs.Count)
+        Dim titre As Cbloc = f.BaseBlocs(0)
+        Assert.Equal(10, titre.TypeGeo)
+        Assert.Equal("title_ba_70.png", titre.data)
+        ClickAt(f, 100, 50)
+        Assert.Same(titre, f.menuBlocs)
+        Pump(400)
+        ClickAt(f, f.toolPoints(0).X, f.toolPoints(0).Y)
+        Assert.True(f.PanelTitle.Visible)
+        f.TextObj.Text = "Salle de jeux"
+        f.BtnValidEditTitle.PerformClick()
+        Assert.Equal("title_ba_166.png", titre.data)
+        Assert.Equal(166, titre.Width)
+        Assert.Equal("Salle de jeux", titre.texte)
+        Assert.True(File.Exists(UserFile("title_ba_166.png")))
+    End Sub
+
+    <Fact>
+    Sub BackgroundPicture_IsCutIntoTwentyTiles()
+        Dim f As FormP = NewPlan()
+        Using bmp As New Bitmap(400, 500)
+            bmp.Save(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files", "fond.png"))
+        End Using
+        f.creationPartitionImage("fond.png")
+        Dim fonds As Integer = 0
+        For i As Integer = 0 To f.BaseBlocs.Count - 1
+            If f.BaseBlocs(i).TypeGeo = 2 AndAlso File.Exists(UserFile(f.BaseBlocs(i).data)) Then fonds += 1
+        Next
+        Assert.Equal(20, fonds)
+        Assert.Equal(20, f.BaseBlocs.Count)
+    End Sub
+
+    <Fact>
+    Sub SaveThenOpen_RestoresThePlan()
+        Dim f As FormP = NewPlan()
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        f.BaseBlocs(0).texte = "Accueil"
+        f.backgroundcolor = Color.Navy
+        f.zoom = 0.5
+        f.origine = New PointF(300, 200)
+        f.calculRender()
+        Dim plan As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "plan.seldevik")
+        f.cheminFile = plan
+        f.EnregistrerToolStripMenuItem.PerformClick()
+        Using zip As ZipArchive = ZipFile.OpenRead(plan)
+            Dim noms As List(Of String) = zip.Entries.Select(Function(en) en.Name).ToList()
+            noms.Sort()
+            Assert.Equal({"overviewseldevik.jpg", "seldevik.xml", "title_ba_70.png"}, noms)
+        End Using
+
+        f.backgroundcolor = Color.LightGray
+        f.zoom = 1
+        f.origine = New PointF(0, 0)
+        WriteUserFolder.Efface_Fichiers()
+        Dim tf As New T3DFiles(UserFile(""))
+        tf.Extract(plan, UserFile(""))
+        f.BaseBlocs = ouvrirPlan(UserFile("seldevik.xml"), f)
+        Assert.Equal(1, f.BaseBlocs.Count)
+        Assert.Equal("Accueil", f.BaseBlocs(0).texte)
+        Assert.Equal(100, f.BaseBlocs(0).X)
+        Assert.True(File.Exists(UserFile("title_ba_70.png")))
+        Assert.Equal(0.5F, f.zoom)
+        Assert.Equal(New PointF(300, 200), f.origine)
+        Assert.Equal(Color.Navy.ToArgb(), f.backgroundcolor.ToArgb())
+    End Sub
+End Class

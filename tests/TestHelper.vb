@@ -1,0 +1,52 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program's main window on a fresh user folder and drives its controls as a user would.
+''' </summary>
+Module TestHelper
+
+    Function NewPlan() As FormP
+        Dim home As String = Path.Combine(Path.GetTempPath(), "seldevik_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(home)
+        Environment.SetEnvironmentVariable("USERPROFILE", home)
+        Dim f As New FormP
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Raises a control's event through its protected On... method, as Windows Forms does.
+    ''' </summary>
+    Sub Raise(ByVal ctl As Object, ByVal methodName As String, ByVal args As EventArgs)
+        ctl.GetType().GetMethod(methodName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, New Type() {args.GetType()}, Nothing).Invoke(ctl, New Object() {args})
+    End Sub
+
+    ''' <summary>
+    ''' Moves the mouse over the world point (x, y) of the canvas, then presses the button there.
+    ''' </summary>
+    Sub ClickAt(ByVal f As FormP, ByVal x As Single, ByVal y As Single, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        Dim sx As Integer = CInt(f.origine.X + x * f.zoom)
+        Dim sy As Integer = CInt(f.origine.Y - y * f.zoom)
+        Raise(f.Ecran, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, sx, sy, 0))
+        Raise(f.Ecran, "OnMouseDown", New MouseEventArgs(button, 1, sx, sy, 0))
+        Raise(f.Ecran, "OnMouseUp", New MouseEventArgs(button, 1, sx, sy, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Lets the window's timers and paint messages run for the given time.
+    ''' </summary>
+    Sub Pump(ByVal ms As Integer)
+        Dim fin As Date = Date.Now.AddMilliseconds(ms)
+        While Date.Now < fin
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Function UserFile(ByVal name As String) As String
+        Return WriteUserFolder.UserFolder & "\Files\" & name
+    End Function
+End Module
