@@ -1,8 +1,8 @@
 Public Class FormImport
 
     ''' <summary>
-    ''' The window stays disabled while a picture is chosen and is enabled again only when no path
-    ''' comes back.
+    ''' The window stays disabled while a picture is chosen. It is enabled again before it closes,
+    ''' since Mono ignores closing a disabled window, or when no path comes back.
     ''' </summary>
     Private Sub BtnImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnImage.Click
 
@@ -10,6 +10,7 @@ Public Class FormImport
         Dim cheminImage As String = AquerirIMG()
         If cheminImage <> "" Then
             FormGen.creationPartitionImage(cheminImage)
+            Me.Enabled = True
             Me.Close()
         Else
             Me.Enabled = True
@@ -36,6 +37,7 @@ Public Class FormImport
             Dim f As New FormImportDxf
             f.Show()
             f.loadDXF(OpenFileDxf.FileName)
+            Me.Enabled = True
             Me.Close()
         Else
             Me.Enabled = True
