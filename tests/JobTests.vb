@@ -104,4 +104,34 @@ Public Class JobTests
         Assert.Equal(New PointF(300, 200), f.origine)
         Assert.Equal(Color.Navy.ToArgb(), f.backgroundcolor.ToArgb())
     End Sub
+
+    <Fact>
+    Sub ExportHtml_LeavesThePageThePlanAndItsPictures()
+        Dim f As FormP = NewPlan()
+        Using bmp As New Bitmap(400, 500)
+            bmp.Save(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files", "fond.png"))
+        End Using
+        f.creationPartitionImage("fond.png")
+        Dim b As New AccessBiblio
+        b.Show()
+        Raise(b.Panel_Images.Controls(0), "OnClick", EventArgs.Empty)
+        ClickAt(f, 40, 20)
+        ClickAt(f, 0, 0, MouseButtons.Right)
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        f.BaseBlocs(f.BaseBlocs.Count - 1).texte = "Accueil"
+
+        Dim dossier As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "export")
+        Directory.CreateDirectory(dossier)
+        f.GoToFolder(dossier)
+        Assert.True(File.Exists(Path.Combine(dossier, "index.html")))
+        Assert.True(File.Exists(Path.Combine(dossier, "javascript", "seldevik.js")))
+        Dim xml As New Xml.XmlDocument
+        xml.Load(Path.Combine(dossier, "seldevik", "seldevik.xml"))
+        Dim images As Xml.XmlNodeList = xml.GetElementsByTagName("data")
+        Assert.Equal(22, images.Count)
+        For Each n As Xml.XmlNode In images
+            Assert.True(File.Exists(Path.Combine(dossier, "seldevik", n.InnerText)), n.InnerText)
+        Next
+    End Sub
 End Class
