@@ -42,6 +42,9 @@ Public Class FormGlobalization
 
         Try
             Application.Restart()
+            ' Under Mono the old process would stay alive without a window and keep the single
+            ' instance, so the new one would hand over to it and quit.
+            End
         Catch ex As Exception
             MsgBox("Restart program")
         End Try

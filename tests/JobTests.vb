@@ -4,7 +4,7 @@ Public Class JobTests
 
     <Fact>
     Sub Start_CreatesTheUserFolders()
-        Dim f As FormP = NewPlan()
+        Dim f As FormP = NewPlan(Nothing)
         For Each d As String In {"Bibliotheque", "Files", "decompress", "Floor", "RenderHTML"}
             Assert.True(Directory.Exists(WriteUserFolder.UserFolder & "\" & d), d)
         Next
@@ -133,5 +133,18 @@ Public Class JobTests
         For Each n As Xml.XmlNode In images
             Assert.True(File.Exists(Path.Combine(dossier, "seldevik", n.InnerText)), n.InnerText)
         Next
+    End Sub
+
+    <Fact>
+    Sub Language_FrenchCaptionsAtTheNextStart()
+        Dim f As FormP = NewPlan("fr-FR")
+        Assert.Equal("Fichier", f.FichierToolStripMenuItem.Text)
+        Assert.Equal("Enregistrer", f.EnregistrerToolStripMenuItem.Text)
+        Assert.Equal("Aide", f.HelpToolStripMenuItem.Text)
+        Assert.Equal("Insérer un titre", f.BtnTitle.Text)
+        Assert.Equal("Exporter en HTML", f.ToolExportHtml.Text)
+        Assert.Equal("Modifier l'objet", f.LabelTitreText.Text)
+        Assert.Equal("Texte :", f.LabelTitre.Text)
+        Assert.Equal("Fermer", f.BtnClose.Text)
     End Sub
 End Class

@@ -7,9 +7,14 @@ Imports System.Reflection
 ''' </summary>
 Module TestHelper
 
-    Function NewPlan() As FormP
+    ''' <summary>
+    ''' The language is written to loca.txt before the start, as the Language window does; Nothing
+    ''' starts without loca.txt.
+    ''' </summary>
+    Function NewPlan(Optional ByVal langue As String = "en-US") As FormP
         Dim home As String = Path.Combine(Path.GetTempPath(), "seldevik_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(home)
+        Directory.CreateDirectory(Path.Combine(home, "VeltaVo", "SELDEVIK"))
+        If langue IsNot Nothing Then File.WriteAllText(Path.Combine(home, "VeltaVo", "SELDEVIK", "loca.txt"), langue)
         Environment.SetEnvironmentVariable("USERPROFILE", home)
         Dim f As New FormP
         f.Show()
