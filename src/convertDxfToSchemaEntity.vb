@@ -135,9 +135,9 @@ Public Class convertDxfToSchemaEntity
         For Linc As Integer = 0 To Lcount - 2
             Dim CigneOLD As String = CLigne
             Try
-                ' Points become commas so the value converts to a number with a comma decimal
-                ' separator. A Nothing line past the end of the file becomes empty.
-                CLigne = TableauDXF(Linc).Replace(".", ",")
+                ' Points become the culture's decimal separator so the value converts to a number
+                ' under any language. A Nothing line past the end of the file becomes empty.
+                CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             Catch ex As Exception
                 CLigne = ""
             End Try
@@ -201,7 +201,7 @@ Public Class convertDxfToSchemaEntity
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             ' Called before the entity is handled, so the BLOCK keyword line already sets BlockID
             ' for the entities that follow it.
@@ -301,7 +301,7 @@ Public Class convertDxfToSchemaEntity
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             Select Case type
@@ -376,7 +376,7 @@ Public Class convertDxfToSchemaEntity
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             Select Case type
@@ -445,7 +445,7 @@ Public Class convertDxfToSchemaEntity
         Dim Pdebut As System.Drawing.PointF = New PointF(-1, -1)
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             ' Codes are read only after the first VERTEX, so the polyline header's own 10/20 are
@@ -557,7 +557,7 @@ Public Class convertDxfToSchemaEntity
         Dim Pdebut As System.Drawing.PointF
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
 
             Select Case typex
@@ -698,7 +698,7 @@ Public Class convertDxfToSchemaEntity
     End Sub
     ''' <summary>
     ''' MTEXT and TEXT entities, written when the text value (" 1") is read. Values here go through
-    ''' trouveval instead of the point-to-comma replacement.
+    ''' trouveval instead of the decimal separator replacement.
     ''' </summary>
     Public Sub trouveMTEXT()
 
@@ -821,7 +821,7 @@ Public Class convertDxfToSchemaEntity
         Dim typex As Short = 0
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             If typex = 2 Then
@@ -934,7 +934,7 @@ Public Class convertDxfToSchemaEntity
         Dim typex As Short = 0
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             'verifier line
@@ -1098,7 +1098,7 @@ Public Class convertDxfToSchemaEntity
         Dim typex As Short = 0
         While un < Lcount - 1
             CLigneOLD = CLigne
-            CLigne = TableauDXF(un).Replace(".", ",")
+            CLigne = TableauDXF(un).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, un)
             If typex = 1 Then
@@ -1184,7 +1184,7 @@ Public Class convertDxfToSchemaEntity
 
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
-            CLigne = TableauDXF(Linc).Replace(".", ",")
+            CLigne = TableauDXF(Linc).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             Select Case type
@@ -1255,7 +1255,7 @@ Public Class convertDxfToSchemaEntity
             Dim CLigneOLD As String = CLigne
 
             Try
-                CLigne = TableauDXF(indexLigne).Replace(".", ",")
+                CLigne = TableauDXF(indexLigne).Replace(".", Application.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             Catch ex As Exception
                 CLigne = ""
             End Try

@@ -147,4 +147,36 @@ Public Class JobTests
         Assert.Equal("Texte :", f.LabelTitre.Text)
         Assert.Equal("Fermer", f.BtnClose.Text)
     End Sub
+
+    <Fact>
+    Sub DxfImport_LaysTheTickedLayersAsBackground()
+        Dim f As FormP = NewPlan()
+        Dim dxf As New FormImportDxf
+        dxf.Show()
+        dxf.loadDXF(TestDxf())
+        Assert.Equal({"Tous les calques", "MURS", "MEUBLES"}, dxf.ListeCalques.Items.Cast(Of String))
+        dxf.ListeCalques.SetItemChecked(1, True)
+        dxf.ListeCalques.SetItemChecked(2, True)
+        dxf.BtnImportCalque.PerformClick()
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\decompress\render_dxf.png"))
+        Assert.True(dxf.BtnInstamap.Enabled)
+        dxf.BtnInstamap.PerformClick()
+        Assert.Equal(20, f.BaseBlocs.Count)
+        Assert.Equal(2, f.BaseBlocs(0).TypeGeo)
+        Assert.True(File.Exists(UserFile(f.BaseBlocs(19).data)))
+    End Sub
+
+    <Fact>
+    Sub DxfImport_ReadsTheFileNumbersUnderEnglish()
+        NewPlan("en-US")
+        Dim s As convertDxfToSchemaEntity = LoadDxf(0)
+        Dim ligne As CBlocDXF = Nothing, cercle As CBlocDXF = Nothing
+        For i As Integer = 0 To s.objetsDXF.Count - 1
+            If s.objetsDXF.Item(i).TypeGeo = 1 AndAlso s.objetsDXF.Item(i).Y1 = 50.25F Then ligne = s.objetsDXF.Item(i)
+            If s.objetsDXF.Item(i).TypeGeo = 2 Then cercle = s.objetsDXF.Item(i)
+        Next
+        Assert.Equal(100.5F, ligne.X1)
+        Assert.Equal(0F, ligne.X)
+        Assert.Equal(New Single() {40, 20, 12.5F}, New Single() {cercle.X, cercle.Y, cercle.RAYON})
+    End Sub
 End Class

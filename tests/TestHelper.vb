@@ -51,6 +51,24 @@ Module TestHelper
         End While
     End Sub
 
+    Function TestDxf() As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "plan.dxf")
+    End Function
+
+    ''' <summary>
+    ''' Reads the test drawing as FormImportDxf does and loads the layer numbered calque (0 for all).
+    ''' </summary>
+    Function LoadDxf(ByVal calque As Integer) As convertDxfToSchemaEntity
+        Dim s As New convertDxfToSchemaEntity
+        s.FImportDXF = New FormImportDxf
+        s.FImportDXF.ProgressBar1.Maximum = 5000
+        s.chargeFichier(TestDxf())
+        s.trouveCalques(New ListBox)
+        s.changeNumCalque(calque)
+        s.chargeElements()
+        Return s
+    End Function
+
     Function UserFile(ByVal name As String) As String
         Return WriteUserFolder.UserFolder & "\Files\" & name
     End Function
