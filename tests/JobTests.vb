@@ -71,7 +71,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub SaveThenOpen_RestoresThePlan()
+    Sub SaveThenOpen_RestoresThePlanAndItsBackgroundColour()
         Dim f As FormP = NewPlan()
         f.BtnTitle.PerformClick()
         ClickAt(f, 100, 50)
@@ -178,5 +178,72 @@ Public Class JobTests
         Assert.Equal(100.5F, ligne.X1)
         Assert.Equal(0F, ligne.X)
         Assert.Equal(New Single() {40, 20, 12.5F}, New Single() {cercle.X, cercle.Y, cercle.RAYON})
+    End Sub
+
+    <Fact>
+    Sub MoveBlock_RadialMenuThenAClickDropsItElsewhere()
+        Dim f As FormP = NewPlan()
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        ClickAt(f, 100, 50)
+        Pump(400)
+        ClickAt(f, f.toolPoints(1).X, f.toolPoints(1).Y)
+        Assert.Equal(0, f.BaseBlocs.Count)
+        Assert.Equal(3, f.outil)
+        ClickAt(f, -200, -80)
+        Assert.Equal(1, f.BaseBlocs.Count)
+        Assert.Equal(New PointF(-200, -80), New PointF(f.BaseBlocs(0).X, f.BaseBlocs(0).Y))
+        Assert.Equal(0, f.outil)
+    End Sub
+
+    <Fact>
+    Sub DeleteBlock_RadialMenuDeleteButton()
+        Dim f As FormP = NewPlan()
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        ClickAt(f, 100, 50)
+        Pump(400)
+        ClickAt(f, f.toolPoints(2).X, f.toolPoints(2).Y)
+        Assert.Equal(0, f.BaseBlocs.Count)
+        Assert.Null(f.menuBlocs)
+    End Sub
+
+    <Fact>
+    Sub PanAndZoom_DragMovesTheOriginAndTheWheelZoomsWithinItsBounds()
+        Dim f As FormP = NewPlan()
+        Dim depart As PointF = f.origine
+        Raise(f.Ecran, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 300, 300, 0))
+        Raise(f.Ecran, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 300, 300, 0))
+        Raise(f.Ecran, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 350, 330, 0))
+        Raise(f.Ecran, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 350, 330, 0))
+        Assert.Equal(New PointF(depart.X + 50, depart.Y + 30), f.origine)
+        Assert.Equal(-f.origine.X, f.TempRender.X)
+
+        Raise(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
+        Assert.Equal(1 / 1.15F, f.zoom, 3)
+        For i As Integer = 1 To 20
+            Raise(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
+        Next
+        Assert.InRange(f.zoom, 0.25F / 1.15F, 0.25F)
+        Pump(1300)
+        Assert.Equal(f.Ecran.Width / f.zoom, f.TempRender.Width, 0)
+        For i As Integer = 1 To 20
+            Raise(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+        Next
+        Assert.Equal(1.0F, f.zoom)
+    End Sub
+
+    <Fact>
+    Sub Overview_RebuildsTheSiteAndOpensItsWindow()
+        Dim f As FormP = NewPlan()
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        f.BtnOverview.PerformClick()
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\RenderHTML\index.html"))
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\RenderHTML\javascript\seldevik.js"))
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\RenderHTML\seldevik\seldevik.xml"))
+        Assert.True(File.Exists(WriteUserFolder.UserFolder & "\RenderHTML\seldevik\title_ba_70.png"))
+        Assert.True(f.overViewForm.Visible)
+        f.CloseoverViewForm()
     End Sub
 End Class
