@@ -36,15 +36,11 @@ Public Class JobTests
     <Fact>
     Sub InsertTitle_ThenEditItsText_PicksTheBannerByLength()
         Dim f As FormP = NewPlan()
-        f.BtnTitle.PerformClick()
-        ClickAt(f, 100, 50)
+        Dim titre As Cbloc = TitleWithMenu(f)
         Assert.Equal(1, f.BaseBlocs.Count)
-        Dim titre As Cbloc = f.BaseBlocs(0)
         Assert.Equal(10, titre.TypeGeo)
         Assert.Equal("title_ba_70.png", titre.data)
-        ClickAt(f, 100, 50)
         Assert.Same(titre, f.menuBlocs)
-        Pump(400)
         ClickAt(f, f.toolPoints(0).X, f.toolPoints(0).Y)
         Assert.True(f.PanelTitle.Visible)
         f.TextObj.Text = "Salle de jeux"
@@ -57,11 +53,7 @@ Public Class JobTests
 
     <Fact>
     Sub BackgroundPicture_IsCutIntoTwentyTiles()
-        Dim f As FormP = NewPlan()
-        Using bmp As New Bitmap(400, 500)
-            bmp.Save(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files", "fond.png"))
-        End Using
-        f.creationPartitionImage("fond.png")
+        Dim f As FormP = PlanWithBackground()
         Dim fonds As Integer = 0
         For i As Integer = 0 To f.BaseBlocs.Count - 1
             If f.BaseBlocs(i).TypeGeo = 2 AndAlso File.Exists(UserFile(f.BaseBlocs(i).data)) Then fonds += 1
@@ -107,11 +99,7 @@ Public Class JobTests
 
     <Fact>
     Sub ExportHtml_LeavesThePageThePlanAndItsPictures()
-        Dim f As FormP = NewPlan()
-        Using bmp As New Bitmap(400, 500)
-            bmp.Save(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files", "fond.png"))
-        End Using
-        f.creationPartitionImage("fond.png")
+        Dim f As FormP = PlanWithBackground()
         Dim b As New AccessBiblio
         b.Show()
         Raise(b.Panel_Images.Controls(0), "OnClick", EventArgs.Empty)
@@ -170,23 +158,16 @@ Public Class JobTests
     Sub DxfImport_ReadsTheFileNumbersUnderEnglish()
         NewPlan("en-US")
         Dim s As convertDxfToSchemaEntity = LoadDxf(0)
-        Dim ligne As CBlocDXF = Nothing, cercle As CBlocDXF = Nothing
-        For i As Integer = 0 To s.objetsDXF.Count - 1
-            If s.objetsDXF.Item(i).TypeGeo = 1 AndAlso s.objetsDXF.Item(i).Y1 = 50.25F Then ligne = s.objetsDXF.Item(i)
-            If s.objetsDXF.Item(i).TypeGeo = 2 Then cercle = s.objetsDXF.Item(i)
-        Next
-        Assert.Equal(100.5F, ligne.X1)
-        Assert.Equal(0F, ligne.X)
+        Dim ligne As CBlocDXF = Trouve(s, Function(b) b.TypeGeo = 1 AndAlso b.Block = "" AndAlso b.X = 0 AndAlso b.Y = 0).Single()
+        Dim cercle As CBlocDXF = Trouve(s, Function(b) b.TypeGeo = 2).Single()
+        Assert.Equal(New Single() {0, 0, 100.5F, 50.25F}, New Single() {ligne.X, ligne.Y, ligne.X1, ligne.Y1})
         Assert.Equal(New Single() {40, 20, 12.5F}, New Single() {cercle.X, cercle.Y, cercle.RAYON})
     End Sub
 
     <Fact>
     Sub MoveBlock_RadialMenuThenAClickDropsItElsewhere()
         Dim f As FormP = NewPlan()
-        f.BtnTitle.PerformClick()
-        ClickAt(f, 100, 50)
-        ClickAt(f, 100, 50)
-        Pump(400)
+        TitleWithMenu(f)
         ClickAt(f, f.toolPoints(1).X, f.toolPoints(1).Y)
         Assert.Equal(0, f.BaseBlocs.Count)
         Assert.Equal(3, f.outil)
@@ -199,10 +180,7 @@ Public Class JobTests
     <Fact>
     Sub DeleteBlock_RadialMenuDeleteButton()
         Dim f As FormP = NewPlan()
-        f.BtnTitle.PerformClick()
-        ClickAt(f, 100, 50)
-        ClickAt(f, 100, 50)
-        Pump(400)
+        TitleWithMenu(f)
         ClickAt(f, f.toolPoints(2).X, f.toolPoints(2).Y)
         Assert.Equal(0, f.BaseBlocs.Count)
         Assert.Null(f.menuBlocs)

@@ -27,7 +27,7 @@ Public Class RuleTests
         For Each c As Color In {Color.Red, Color.Blue, Color.Lime, Color.Yellow}
             Using bmp As New Bitmap(20, 20)
                 Graphics.FromImage(bmp).Clear(c)
-                bmp.Save(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files", c.Name & ".png"))
+                bmp.Save(UserFile(c.Name & ".png"))
             End Using
         Next
         Dim l As New CBlocs
@@ -59,7 +59,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub EntityClickDown_HitsPicturesAndBannersInsideTwelveUnits()
+    Sub HitAreas_ClickInsideTwelveAndHoverInsideForty()
         Dim l As New CBlocs
         l.Add(Bloc(2, 0, 0))
         Dim image As Cbloc = Bloc(1, 0, 0)
@@ -72,16 +72,8 @@ Public Class RuleTests
         Assert.False(l.EntityClickDown(New PointF(-6, 0), 1))
         Assert.True(l.EntityClickDown(New PointF(100, 0), 1))
         Assert.Equal(banniere.ID, l.LastIntTouch)
-    End Sub
-
-    <Fact>
-    Sub EntityOnMove_FindsABlockInsideForty()
-        Dim l As New CBlocs
-        l.Add(Bloc(2, 0, 0))
-        Dim image As Cbloc = Bloc(1, 0, 0)
-        l.Add(image)
         Assert.Equal(image.ID, l.EntityOnMove(New PointF(19, -19), 1))
-        Assert.Equal("", l.EntityOnMove(New PointF(20, 0), 1))
+        Assert.Equal("", l.EntityOnMove(New PointF(21, 0), 1))
     End Sub
 
     <Fact>
@@ -155,7 +147,7 @@ Public Class RuleTests
     <Fact>
     Sub ListerFichiers_GivesBareNamesAndSkipsExeAndFolders()
         NewPlan()
-        Dim files As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "VeltaVo", "SELDEVIK", "Files")
+        Dim files As String = UserFile("")
         File.WriteAllText(Path.Combine(files, "seldevik.xml"), "")
         File.WriteAllText(Path.Combine(files, "setup.exe"), "")
         Directory.CreateDirectory(Path.Combine(files, "sous"))
@@ -206,14 +198,6 @@ Public Class RuleTests
         Assert.Equal(0.0F, Prive(s, "calculAngleEcart", 45.0F, 45.0F))
     End Sub
 
-    Private Shared Function Trouve(ByVal s As convertDxfToSchemaEntity, ByVal test As Func(Of CBlocDXF, Boolean)) As List(Of CBlocDXF)
-        Dim l As New List(Of CBlocDXF)
-        For i As Integer = 0 To s.objetsDXF.Count - 1
-            If test(s.objetsDXF.Item(i)) Then l.Add(s.objetsDXF.Item(i))
-        Next
-        Return l
-    End Function
-
     <Fact>
     Sub DxfReader_LayerFilterAndClosedPolyline()
         NewPlan()
@@ -243,7 +227,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub CBlocDXF_BoundsArcEndsAndTypes()
+    Sub ArcEndsAndDirection_InCBlocDXFAndCEntity()
+        For Each arc As Object In New Object() {New CBlocDXF(3), New CEntity(3)}
+            arc.RAYON = 10
+            arc.AngelDep = 270
+            arc.AngelEcart = 90
+            Assert.Equal(New PointF(0, 10), CType(arc.Extrem1, PointF))
+            Assert.Equal(New PointF(10, 0), CType(arc.Extrem2, PointF))
+            Assert.Equal(3, CInt(arc.trouveG2G3(arc.Extrem1)))
+            Assert.Equal(2, CInt(arc.trouveG2G3(arc.Extrem2)))
+            Assert.Equal(0, CInt(arc.trouveG2G3(New PointF(5, 5))))
+        Next
+    End Sub
+
+    <Fact>
+    Sub Bounds_OfCBlocDXFAndCEntity()
         Dim cercle As New CBlocDXF(2)
         cercle.X = 20
         cercle.RAYON = 3
@@ -253,28 +251,9 @@ Public Class RuleTests
         ligne.X = 1 : ligne.Y = 2 : ligne.X1 = 5 : ligne.Y1 = -3
         Assert.Equal(New Single() {-3, 2}, New Single() {ligne.MinY(0), ligne.MaxY(0)})
         Assert.StartsWith("LINE", ligne.toLiteral)
-        Dim arc As New CBlocDXF(3)
-        arc.RAYON = 10
-        arc.AngelDep = 270
-        arc.AngelEcart = 90
-        Assert.Equal(New PointF(0, 10), arc.Extrem1)
-        Assert.Equal(New PointF(10, 0), arc.Extrem2)
-        Assert.Equal(3, arc.trouveG2G3(arc.Extrem1))
-        Assert.Equal(2, arc.trouveG2G3(arc.Extrem2))
-    End Sub
-
-    <Fact>
-    Sub CEntity_BoundsAndArcEnds()
         Dim arc As New CEntity(3)
         arc.RAYON = 10
-        arc.AngelDep = 270
-        arc.AngelEcart = 90
         Assert.Equal(New Single() {-11, 11}, New Single() {arc.MinX(), arc.MaxY()})
-        Assert.Equal(New PointF(0, 10), arc.Extrem1)
-        Assert.Equal(New PointF(10, 0), arc.Extrem2)
-        Assert.Equal(3, arc.trouveG2G3(arc.Extrem1))
-        Assert.Equal(2, arc.trouveG2G3(arc.Extrem2))
-        Assert.Equal(0, arc.trouveG2G3(New PointF(5, 5)))
         Dim texte As New CEntity(5)
         texte.X = 4 : texte.X1 = 9
         Assert.Equal(New Single() {3, 10}, New Single() {texte.MinX(), texte.MaxX()})

@@ -41,6 +41,17 @@ Module TestHelper
     End Sub
 
     ''' <summary>
+    ''' Drops a title at (100, 50), then clicks its anchor and waits for the radial menu to open.
+    ''' </summary>
+    Function TitleWithMenu(ByVal f As FormP) As Cbloc
+        f.BtnTitle.PerformClick()
+        ClickAt(f, 100, 50)
+        ClickAt(f, 100, 50)
+        Pump(400)
+        Return f.BaseBlocs(0)
+    End Function
+
+    ''' <summary>
     ''' Lets the window's timers and paint messages run for the given time.
     ''' </summary>
     Sub Pump(ByVal ms As Integer)
@@ -69,7 +80,33 @@ Module TestHelper
         Return s
     End Function
 
+    ''' <summary>
+    ''' The elements the DXF reader collected that pass the test.
+    ''' </summary>
+    Function Trouve(ByVal s As convertDxfToSchemaEntity, ByVal test As Func(Of CBlocDXF, Boolean)) As List(Of CBlocDXF)
+        Dim l As New List(Of CBlocDXF)
+        For i As Integer = 0 To s.objetsDXF.Count - 1
+            If test(s.objetsDXF.Item(i)) Then l.Add(s.objetsDXF.Item(i))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' A file of the user's Files folder, with "/" so that GDI+ takes the path too.
+    ''' </summary>
     Function UserFile(ByVal name As String) As String
-        Return WriteUserFolder.UserFolder & "\Files\" & name
+        Return (WriteUserFolder.UserFolder & "\Files\" & name).Replace("\", "/")
+    End Function
+
+    ''' <summary>
+    ''' Starts a plan whose background is a 400 by 500 picture cut into tiles, as Import image does.
+    ''' </summary>
+    Function PlanWithBackground() As FormP
+        Dim f As FormP = NewPlan()
+        Using bmp As New Bitmap(400, 500)
+            bmp.Save(UserFile("fond.png"))
+        End Using
+        f.creationPartitionImage("fond.png")
+        Return f
     End Function
 End Module
