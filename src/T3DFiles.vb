@@ -4,11 +4,12 @@ Imports System.IO.Compression
 ''' The .seldevik package: a zip of the plan's files, each under its name in the package.
 ''' </summary>
 Public Class T3DFiles
-    Private _chemin As String
     Private _fichiers As New ArrayList
 
+    ''' <summary>
+    ''' Save and Extract are given the package's path again, so chemin is not kept.
+    ''' </summary>
     Public Sub New(ByVal chemin As String)
-        _chemin = chemin
     End Sub
 
     Public Sub Add_Files(ByVal fullPath As String, ByVal nameInPackage As String)
