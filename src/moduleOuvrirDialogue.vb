@@ -28,10 +28,10 @@ Module moduleOuvrirDialogue
             For Each n2 In n.ChildNodes
                 If n2.LocalName = "originex" Then
                     ' CInt rounds away any fraction that was saved with the origin.
-                    frm.origine.X = CInt(n2.InnerText)
+                    frm.origine.X = CInt(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "originey" Then
-                    frm.origine.Y = CInt(n2.InnerText)
+                    frm.origine.Y = CInt(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "zoom" Then
                     ' The comma is swapped for a dot so a zoom saved as "1,5" reads back as 1.5.
@@ -55,16 +55,16 @@ Module moduleOuvrirDialogue
                     cc.TypeGeo = CInt(n2.InnerText)
                 End If
                 If n2.LocalName = "x" Then
-                    cc.X = CSng(n2.InnerText)
+                    cc.X = CSng(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "y" Then
-                    cc.Y = CSng(n2.InnerText)
+                    cc.Y = CSng(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "w" Then
-                    cc.Width = CSng(n2.InnerText)
+                    cc.Width = CSng(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "h" Then
-                    cc.Height = CSng(n2.InnerText)
+                    cc.Height = CSng(Val(n2.InnerText.Replace(",", ".")))
                 End If
                 If n2.LocalName = "texte" Then
                     cc.texte = n2.InnerText

@@ -125,6 +125,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Sub OuvrirPlan_ReadsAPlanSavedUnderFrenchUnderEnglish()
+        NewPlan("fr-FR")
+        Dim blocs As New CBlocs
+        Dim b As Cbloc = Bloc(1, 40, -12.5)
+        b.Width = 21.12
+        blocs.Add(b)
+        Dim xml As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "plan.xml")
+        sauvegardePlan(blocs, xml, New PointF(478.6, 300.4), 1, Color.White)
+        Dim f As FormP = NewPlan("en-US")
+        Dim l As CBlocs = ouvrirPlan(xml, f)
+        Assert.Equal(New PointF(479, 300), f.origine)
+        Assert.Equal(New Single() {40, -12.5F, 21.12F}, New Single() {l(0).X, l(0).Y, l(0).Width})
+    End Sub
+
+    <Fact>
     Sub ReturnColorHTML_NamesAndHexCodes()
         Assert.Equal("blue", ReturnColorHTML(Color.Blue))
         Assert.Equal("Red", ReturnColorHTML(Color.FromArgb(255, 0, 0)))
