@@ -359,6 +359,9 @@ Public Class FormP
     End Sub
 
     Private Sub Ecran_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ecran.MouseDown
+        ' Mono sends the wheel to the window that holds the focus, and a click on the canvas moves
+        ' none, so the wheel would stay with the library window.
+        Me.Focus()
         CloseoverViewForm()
         XT = Math.Round((e.X - origine.X) / zoom, 4)
         YT = Math.Round((origine.Y - e.Y) / zoom, 4)
