@@ -95,9 +95,13 @@ function poser(el, r) {
   el.style.height = r.height + "px";
 }
 
+// Internet Explorer's engine (the Overview window on Windows) reads a local file only through
+// MSXML, whose nodes have no textContent, so the text is parsed on both paths.
 window.addEventListener("load", function () {
-  var req = new XMLHttpRequest();
+  var req = location.protocol === "file:" && "ActiveXObject" in window ? new ActiveXObject("Microsoft.XMLHTTP") : new XMLHttpRequest();
   req.open("GET", "seldevik/seldevik.xml");
-  req.onload = function () { afficher(req.responseXML); };
+  req.onreadystatechange = function () {
+    if (req.readyState === 4) afficher(new DOMParser().parseFromString(req.responseText, "text/xml"));
+  };
   req.send();
 });
