@@ -242,7 +242,8 @@ Module Aquisition_fichiers_ext
         Dim borne As Integer = 3000
 
         ' Only an image with a side above 3000 is resized and re-encoded as JPEG at quality 80.
-        ' Smaller files are copied byte for byte, keeping their format.
+        ' Smaller files are copied byte for byte, keeping their format; a failed copy is raised to
+        ' the caller.
         If myImage.Width > borne Or myImage.Height > borne Then
             Dim imageResizWidth As Integer
             Dim imageResizHeight As Integer
@@ -269,6 +270,8 @@ Module Aquisition_fichiers_ext
             Dim grphCadre As Graphics
             grphCadre = System.Drawing.Graphics.FromImage(Mybmp)
             grphCadre.DrawImage(myImage, 0, 0, imageResizWidth, imageResizHeight)
+            grphCadre.Dispose()
+            myImage.Dispose()
 
             Dim parameter As EncoderParameters
             Dim ImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
@@ -279,10 +282,11 @@ Module Aquisition_fichiers_ext
             Mybmp.Save(imageDestination.Replace("\", "/"), ImageCodecInfo, parameter)
             Mybmp.Dispose()
         Else
+            myImage.Dispose()
             Try
                 FileCopy(imageOrigine, imageDestination)
             Catch ex As Exception
-
+                Throw
             End Try
 
         End If
@@ -312,6 +316,8 @@ Module Aquisition_fichiers_ext
         ' with t=50.
         Dim t As Integer = (200 - ImageResizHeight) / 2
         grphCadre.DrawImage(myImage, 0, t, ImageResizWidth, ImageResizHeight)
+        grphCadre.Dispose()
+        myImage.Dispose()
         Dim parameter As EncoderParameters
         Dim ImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
         parameter = New EncoderParameters(1)

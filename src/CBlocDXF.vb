@@ -56,7 +56,7 @@ Public Class CBlocDXF
     Public Property ID() As String
         Get
 
-            If _TypeGeo <> 5 And _TypeGeo <> 2 Then
+            If _TypeGeo <> 5 And _TypeGeo <> 3 Then
                 ' Math.Round rounds halves to even, so 2.5 gives 2 and 3.5 gives 4; elements
                 ' closer than about half a unit can share a key.
                 Return Math.Round(_X) & "_" & Math.Round(_Y) & "_" & Math.Round(_X1) & "_" & Math.Round(_Y1) & "_" & Math.Round(_RAYON) & "_" & Math.Round(_TypeGeo) 'permet de l'identifier dans le programme
@@ -496,9 +496,8 @@ Public Class CBlocDXF
             X1 = pointA.X
             Y1 = pointA.Y
 
-            ' The first chord runs from the start straight to the end, then each step goes back
-            ' one thirtieth toward the start.
-            For i = 30 To 1 Step -1
+            ' Each chord runs one thirtieth of the sweep further, from the start to the end.
+            For i = 1 To 30
                 pointB = ExtremByEcart(i)
                 X2 = pointB.X
                 Y2 = pointB.Y
@@ -558,8 +557,8 @@ Public Class CBlocDXF
 
         Dim ang As Single
         ang = distanceRayon(M.X, M.Y, X, Y, 0) * degrées
-        ' Only 90-degree sweeps starting at 0, 180 or 270 are tested, 270 twice for two quadrants;
-        ' every other arc gives False. Bounds are strict.
+        ' Only 90-degree sweeps starting at 0, 90, 180 or 270 are tested; every other arc gives
+        ' False. Bounds are strict.
         If Math.Round(_AngelDep) = 0 And Math.Round(_AngelEcart) = 90 Then
             If ang > 270 And ang < 360 Then
                 Return True
@@ -575,8 +574,8 @@ Public Class CBlocDXF
                 Return True
             End If
         End If
-        If Math.Round(_AngelDep) = 270 And Math.Round(_AngelEcart) = 90 Then
-            If ang > 270 And ang < 360 Then
+        If Math.Round(_AngelDep) = 90 And Math.Round(_AngelEcart) = 90 Then
+            If ang > 180 And ang < 270 Then
                 Return True
             End If
         End If
@@ -727,6 +726,7 @@ Public Class CBlocDXF
         Catch ex As Exception
 
         End Try
+        crayon.Dispose()
 
     End Sub
 

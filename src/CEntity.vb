@@ -97,12 +97,12 @@ Public Class CEntity
     End Property
 
     ''' <summary>
-    ''' ID = type, X and Y separated by "_", then X1, Y1 and RAYON with no separator. Example for a
-    ''' line (1.5, 2)-(3, 4) under a comma-decimal culture: "LIN_1_5_2340". Entities of the same
-    ''' type and coordinates get the same ID.
+    ''' ID = type, X, Y, X1, Y1 and RAYON separated by "_". Example for a line (1.5, 2)-(3, 4) under
+    ''' a comma-decimal culture: "LIN_1_5_2_3_4_0". Entities of the same type and coordinates get the
+    ''' same ID.
     ''' </summary>
     Sub affecteID()
-        Me._ID = Me.returnType & "_" & sp(Me._X) & "_" & sp(Me._Y) & sp(Me._X1) & sp(Me._Y1) & sp(Me._RAYON)
+        Me._ID = Me.returnType & "_" & sp(Me._X) & "_" & sp(Me._Y) & "_" & sp(Me._X1) & "_" & sp(Me._Y1) & "_" & sp(Me._RAYON)
     End Sub
 
     Function returnType() As String
@@ -481,12 +481,13 @@ Public Class CEntity
 
     ''' <summary>
     ''' Default property: entity(zoom) builds a new Arial font of sizeTexte * zoom pixels on every
-    ''' read, e.g. 8 * 1.5 = 12 px. A value set here is replaced on the next read. A size of 0 makes
-    ''' the Font constructor throw.
+    ''' read, e.g. 8 * 1.5 = 12 px, and disposes the one it built before. A value set here is
+    ''' replaced on the next read. A size of 0 makes the Font constructor throw.
     ''' </summary>
     Default Public Property fontTexte(ByVal zoom As Single) As Font
         Get
             Dim size As Single = _sizeTexte * zoom
+            If _fontTexte IsNot Nothing Then _fontTexte.Dispose()
 
             If _textsouligne Then
                 _fontTexte = New Font("Arial", size, FontStyle.Underline, GraphicsUnit.Pixel)
@@ -980,9 +981,8 @@ Public Class CEntity
             Dim a1 As Single = p1.X
             Dim b1 As Single = p1.Y
             Dim i As Integer
-            ' The first pass tests the straight chord from Extrem1 to Extrem2. The next passes
-            ' walk the 30 sub-chords from the end back to the start.
-            For i = 30 To 0 Step -1
+            ' The passes walk the 30 sub-chords from the start to the end.
+            For i = 1 To 30
                 Dim p2 As PointF = ExtremByEcart(i)
                 Dim a2 As Single = p2.X
                 Dim b2 As Single = p2.Y
@@ -1082,8 +1082,8 @@ Public Class CEntity
 
         Dim ang As Single = functionGeo.distanceRayon(M.X, M.Y, Me.X, Me.Y, 0) * functionGeo.degrées
 
-        ' Only quarter arcs (rounded AngelEcart 90) that start at 0, 180 or 270 are recognised.
-        ' The angle bounds are open, and any other arc returns False.
+        ' Only quarter arcs (rounded AngelEcart 90) that start at 0, 90, 180 or 270 are
+        ' recognised. The angle bounds are open, and any other arc returns False.
         If Math.Round(_AngelDep) = 0 And Math.Round(_AngelEcart) = 90 Then
             If ang > 270 And ang < 360 Then Return True
         End If
@@ -1095,10 +1095,8 @@ Public Class CEntity
         If Math.Round(_AngelDep) = 270 And Math.Round(_AngelEcart) = 90 Then
             If ang > 0 And ang < 90 Then Return True
         End If
-        ' Together with the block above, a quarter arc starting at 270 accepts both 0..90 and
-        ' 270..360.
-        If Math.Round(_AngelDep) = 270 And Math.Round(_AngelEcart) = 90 Then
-            If ang > 270 And ang < 360 Then Return True
+        If Math.Round(_AngelDep) = 90 And Math.Round(_AngelEcart) = 90 Then
+            If ang > 180 And ang < 270 Then Return True
         End If
 
         Return False
@@ -1179,12 +1177,12 @@ Public Class CEntity
         Dim approximat As Short = 1
 
         ' Passing -1 keeps both tolerances at 1. Example: zoom 2 gives val 5; zoom 0.5 gives val
-        ' 30 and approximat 20. Zoom 0, or one small enough that 10/zoom exceeds the Short range,
-        ' makes CInt throw OverflowException.
+        ' 30 and approximat 20; from zoom 20 up val stays 1. Zoom 0, or one small enough that
+        ' 10/zoom exceeds the Short range, makes CInt throw OverflowException.
         If zoom <> -1 Then
 
             If zoom >= 1 Then
-                val = CInt(10 / zoom)
+                val = Math.Max(1, CInt(10 / zoom))
 
             End If
 
@@ -1264,7 +1262,7 @@ Public Class CEntity
         If zoom <> -1 Then
 
             If zoom >= 1 Then
-                val = CInt(10 / zoom)
+                val = Math.Max(1, CInt(10 / zoom))
 
             End If
 
@@ -1535,6 +1533,10 @@ Public Class CEntity
         Catch ex As Exception
 
         End Try
+        penTrait.Dispose()
+        psBrush.Dispose()
+        sBrush.Dispose()
+        SF.Dispose()
 
     End Sub
 
@@ -1573,6 +1575,8 @@ Public Class CEntity
         g.DrawRectangle(penCadre, rect)
         Me.PaintPoint(g, Origine, zoom, New Point(Me.X, Me.Y))
         Me.PaintPoint(g, Origine, zoom, New Point(Me.X1, Me.Y1))
+        penCadre.Dispose()
+        SF.Dispose()
 
     End Sub
 

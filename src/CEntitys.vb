@@ -350,7 +350,9 @@ Public Class CEntitys
             ' to match. The empty check is needed because IndexOf of an empty string returns 0,
             ' which would outline every box.
             If Not t.TEXTE.ToLower.IndexOf(searchText) = -1 And searchText <> "" Then
-                g.DrawRectangle(New Pen(Color.Red, 2), rect)
+                Using penRouge As New Pen(Color.Red, 2)
+                    g.DrawRectangle(penRouge, rect)
+                End Using
             Else
                 g.DrawRectangle(Pens.White, rect)
             End If
@@ -361,7 +363,9 @@ Public Class CEntitys
             Else
                 g.DrawString(t.TEXTE, Police, Brushes.Black, rect, sf)
             End If
+            Police.Dispose()
         Next j
+        sf.Dispose()
     End Sub
     ''' <summary>
     ''' Only labels (TypeGeo 5) are positioned, each given the drawing's MaxY and MaxX with dec 1.

@@ -179,7 +179,9 @@ Public Class Cbloc
         ' frame is drawn.
         Dim fic As String = WriteUserFolder.UserFolder & "\Files\" & _data
         If System.IO.File.Exists(fic) Then
-            g.DrawImage(Image.FromFile(fic.Replace("\", "/")), rect)
+            Using img As Image = Image.FromFile(fic.Replace("\", "/"))
+                g.DrawImage(img, rect)
+            End Using
         Else
             g.DrawRectangle(p, rect) '  draw the arbitrary rect 
         End If
@@ -188,6 +190,9 @@ Public Class Cbloc
             rect.Height = CInt(Height - 12)
             g.DrawString(_texte, fnt, Brushes.Black, rect, SFormat)
         End If
+        SFormat.Dispose()
+        fnt.Dispose()
+        p.Dispose()
     End Sub
     Public Sub PaintPoint(g As Graphics, Origine As PointF, zoom As Single)
         ' This draws an 8-pixel marker centred on (X,Y), with Y flipped like in Paint.

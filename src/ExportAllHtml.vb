@@ -192,7 +192,7 @@ Module ExportAllHtml
 
                     CopieFileExecuteHTML(ent, FolderDest + "\" + enfant)
 
-                Else
+                ElseIf System.IO.Directory.Exists(ent) Then
                     If System.IO.Directory.Exists(FolderDest + "\" + enfant) = False Then
                         System.IO.Directory.CreateDirectory(FolderDest + "\" + enfant)
                     End If

@@ -8,6 +8,7 @@ Public Class FormImportDxf
         ' Works on a copy in the decompress folder, and chemindxf points to that copy.
         copieFileExecute(pathdxf, UserFolder & "\decompress\" & nomFichier(pathdxf))
         s = New convertDxfToSchemaEntity
+        schemaObjets = New CEntitys
         Cursor = Cursors.WaitCursor
         Refresh()
         chemindxf = UserFolder & "\decompress\" & nomFichier(pathdxf)
@@ -23,8 +24,8 @@ Public Class FormImportDxf
     Private Sub FormImportDxf_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         s = New convertDxfToSchemaEntity
         s.FImportDXF = Me
-        ' schemaObjets is only created here, so each import click adds to the objects from earlier
-        ' clicks.
+        ' schemaObjets is created again only when a file is loaded, so each import click adds to
+        ' the objects from earlier clicks.
         schemaObjets = New CEntitys
     End Sub
     Private Sub ListeDesBlocks()
@@ -324,7 +325,8 @@ Public Class FormImportDxf
         Dim mondossier As String = "render"
         ' e.g. a drawing 500 wide and 300 high gives coef 4 and a 2000 x 1200 canvas.
         coef = largeurCanva / largeurOrigin
-        hauteurCanva = hauteurOrigin * coef
+        ' At least one pixel high, for a drawing much wider than high.
+        hauteurCanva = Math.Max(1, hauteurOrigin * coef)
         ' The X offset moves MinX to 0, and the Y offset is taken from MaxY, both in canvas
         ' pixels.
         Dim f As New PointF(CSng(schemaObjets.MinX(1)) * coef * -1, CSng(schemaObjets.MaxY(1)) * coef)
@@ -347,8 +349,12 @@ Public Class FormImportDxf
         ' Overwritten on every call. BtnInstamap_Click reads this same path.
         rendu.Save(name.Replace("\", "/"))
         Dim rendu2 As Image = rendu
-        ' The preview gets a copy of the bitmap, not the one just saved.
+        ' The preview gets a copy of the bitmap, not the one just saved, and the previous copy is
+        ' released.
+        If PictureOverview.Image IsNot Nothing Then PictureOverview.Image.Dispose()
         PictureOverview.Image = rendu2.Clone
+        g.Dispose()
+        rendu.Dispose()
 
 
     End Sub
@@ -384,12 +390,13 @@ Public Class FormImportDxf
             SimplifieImageByCopie(name, myfilename)
 
         Catch ex As Exception
-            ' One retry. A second failure is ignored, and creationPartitionImage is still called.
+            ' One retry. A second failure is shown, and the window stays open.
             Try
                 SimplifieImageByCopie(name, myfilename)
 
             Catch ex2 As Exception
-
+                MsgBox(ex2.Message)
+                Exit Sub
             End Try
         End Try
         WriteUserFolder.FormGen.creationPartitionImage("render_dxf_" & aleastr & ".png")

@@ -21,6 +21,7 @@ Public Class FormP
     Friend TempimgDATA As Image
     Friend pointBlocs As Cbloc
     Friend menuBlocs As Cbloc
+    Friend moveBlocs As Cbloc
     Friend TempRender As CRender
     ''' <summary>
     ''' World point of the last mouse down (XT, YT), of the last mouse move (XTM, YTM), and of the
@@ -111,7 +112,8 @@ Public Class FormP
                     zoom = 1
                     Exit Sub
                 ElseIf zoom < 1 Then
-                    Effectue_zoom_global(mouseXY, Me, 0.85)
+                    ' The last step stops at zoom 1, so the origin is computed for the zoom kept.
+                    Effectue_zoom_global(mouseXY, Me, Math.Max(0.85, zoom))
                     zoom_normal(mouseXY, Me)
                 End If
             End If
@@ -240,10 +242,12 @@ Public Class FormP
             Dim trts As New Rectangle(origine.X + edit.X * zoom - te / 2, origine.Y - (edit.Y * zoom + te / 2), te, te)
             Dim rects As New RectangleF(trts.X, trts.Y, trts.Width, trts.Height)
 
+            Dim crayon As New Pen(Color.Black, 2)
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
-            gr.DrawEllipse(New Pen(Color.Black, 2), rects)
+            gr.DrawEllipse(crayon, rects)
             Dim img As Image = Image.FromFile((Application.StartupPath & "\DataImg\edit.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 9, rects.Y + 7, img.Width, img.Height)
+            img.Dispose()
             ra = (AngleTotal - 25) * radians
             edit.X = Math.Cos(ra) * rad + menuBlocs.X
             edit.Y = Math.Sin(ra) * rad + menuBlocs.Y
@@ -254,9 +258,10 @@ Public Class FormP
             rects = New RectangleF(trts.X, trts.Y, trts.Width, trts.Height)
 
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
-            gr.DrawEllipse(New Pen(Color.Black, 2), rects)
+            gr.DrawEllipse(crayon, rects)
             img = Image.FromFile((Application.StartupPath & "\DataImg\Move.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 7, rects.Y + 7, img.Width, img.Height)
+            img.Dispose()
 
             ra = (AngleTotal - 50) * radians
             edit.X = Math.Cos(ra) * rad + menuBlocs.X
@@ -268,9 +273,11 @@ Public Class FormP
             rects = New RectangleF(trts.X, trts.Y, trts.Width, trts.Height)
 
             gr.FillEllipse(Brushes.WhiteSmoke, rects)
-            gr.DrawEllipse(New Pen(Color.Black, 2), rects)
+            gr.DrawEllipse(crayon, rects)
             img = Image.FromFile((Application.StartupPath & "\DataImg\cancel.png").Replace("\", "/"))
             gr.DrawImage(img, rects.X + 8, rects.Y + 8, img.Width, img.Height)
+            img.Dispose()
+            crayon.Dispose()
         End If
     End Sub
 
@@ -345,6 +352,8 @@ Public Class FormP
     ''' so it must be rebuilt after any change to BaseBlocs, origine or zoom.
     ''' </summary>
     Friend Sub calculRender()
+        ' The previous render is released before it is replaced.
+        If TempRender IsNot Nothing Then TempRender.dataFile.Dispose()
         TempRender = New CRender
         TempRender.X = (origine.X / zoom) * -1
         TempRender.Y = (origine.Y / zoom)
@@ -353,6 +362,7 @@ Public Class FormP
         Dim im As Bitmap = New Bitmap(Ecran.Width, Ecran.Height)
         Dim grs As Graphics = Graphics.FromImage(im)
         BaseBlocs.Paint(grs, New PointF(origine.X, origine.Y), zoom)
+        grs.Dispose()
         Dim tt As Integer = (Rnd() * 15000)
         TempRender.dataFile = im
         Ecran.Refresh()
@@ -379,9 +389,10 @@ Public Class FormP
             End If
             onObjXY = New PointF(XTM, YTM)
             If onPoint(onObjXY, toolPoints(1)) Then
-                ' The block is taken out of BaseBlocs and comes back only when tool 3 drops it
-                ' with a left click.
+                ' The block is taken out of BaseBlocs and comes back when tool 3 drops it with a
+                ' left click, or where it was with a right click.
                 TempBlocs = menuBlocs.Clone()
+                moveBlocs = menuBlocs
                 BaseBlocs.Remove(menuBlocs.ID)
                 menuBlocs = Nothing
                 outil = 3
@@ -443,6 +454,7 @@ Public Class FormP
             End Select
         End If
         If e.Button = MouseButtons.Right Then
+            If outil = 3 Then BaseBlocs.Add(moveBlocs) : calculRender()
             outil = 0
             clikOutil = 0
             TempBlocs = Nothing
@@ -506,6 +518,7 @@ Public Class FormP
 
     Private Sub BtnAddElement_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddElement.Click
         menuBlocs = Nothing
+        PanelTitle.Visible = False
         If Biblio Is Nothing Then
             Biblio = New AccessBiblio
         Else
@@ -592,6 +605,7 @@ Public Class FormP
 
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOverview.Click
         menuBlocs = Nothing
+        PanelTitle.Visible = False
         ' The plan XML is written before the overview opens.
         sauvegardePlan(BaseBlocs, WriteUserFolder.UserFolder & "\Files\seldevik.xml", origine, zoom, backgroundcolor)
         initializeSite()
@@ -613,6 +627,7 @@ Public Class FormP
 
     Private Sub BtnColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnColor.Click
         menuBlocs = Nothing
+        PanelTitle.Visible = False
         Dim c As New ColorDialog
         c.AllowFullOpen = True
         c.Color = backgroundcolor
@@ -736,6 +751,7 @@ Public Class FormP
         WriteUserFolder.FormGen.ProgressBarPlan.Value = 5
         WriteUserFolder.FormGen.ProgressBarPlan.Refresh()
         WriteUserFolder.FormGen.CreateImages(im, hauteur * 4, startname)
+        im.Dispose()
         WriteUserFolder.FormGen.ProgressBarPlan.Value = 6
         WriteUserFolder.FormGen.ProgressBarPlan.Refresh()
         WriteUserFolder.FormGen.calculRender()
@@ -764,6 +780,7 @@ Public Class FormP
 
         ' The column number and posY make each tile name unique within one split.
         finalbmp.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_1_" & posY & ext).Replace("\", "/"))
+        graph1.Dispose() : finalbmp.Dispose()
         Dim Block_Fond_1 As New Cbloc(2)
         Block_Fond_1.data = idstr & "_fondback_1_" & posY & ext
         Block_Fond_1.X = (t * 2 * -1) - posX
@@ -776,6 +793,7 @@ Public Class FormP
         Dim graph2 As Graphics = Graphics.FromImage(finalbmp2)
         graph2.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
         finalbmp2.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_2_" & posY & ext).Replace("\", "/"))
+        graph2.Dispose() : finalbmp2.Dispose()
         Dim Block_Fond_2 As New Cbloc(2)
         Block_Fond_2.data = idstr & "_fondback_2_" & posY & ext
         Block_Fond_2.X = (t) * -1 - posX
@@ -788,6 +806,7 @@ Public Class FormP
         Dim graph3 As Graphics = Graphics.FromImage(finalbmp3)
         graph3.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t * 2, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
         finalbmp3.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_3_" & posY & ext).Replace("\", "/"))
+        graph3.Dispose() : finalbmp3.Dispose()
         Dim Block_Fond_3 As New Cbloc(2)
         Block_Fond_3.data = idstr & "_fondback_3_" & posY & ext
         Block_Fond_3.X = (0) - posX
@@ -800,6 +819,7 @@ Public Class FormP
         Dim graph4 As Graphics = Graphics.FromImage(finalbmp4)
         graph4.DrawImage(im, New Rectangle(0, 0, t + imgComple, hauteur + imgComple), New Rectangle(t * 3, posY, t + imgComple, hauteur + imgComple), GraphicsUnit.Pixel)
         finalbmp4.Save((WriteUserFolder.UserFolder & "\Files\" & idstr & "_fondback_4_" & posY & ext).Replace("\", "/"))
+        graph4.Dispose() : finalbmp4.Dispose()
         Dim Block_Fond_4 As New Cbloc(2)
         Block_Fond_4.data = idstr & "_fondback_4_" & posY & ext
         Block_Fond_4.X = (t) - posX
@@ -822,10 +842,9 @@ Public Class FormP
     End Sub
 
     Private Sub ToolExportHtml_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolExportHtml.Click
-        ' The dialog result is not tested. GoToFolder proceeds only when SelectedPath is an
-        ' existing folder.
-        FolderBrowserDialog1.ShowDialog()
-        GoToFolder(FolderBrowserDialog1.SelectedPath)
+        ' Only a folder chosen with OK is exported to. GoToFolder proceeds only when SelectedPath
+        ' is an existing folder.
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then GoToFolder(FolderBrowserDialog1.SelectedPath)
 
     End Sub
 
@@ -854,7 +873,7 @@ Public Class FormP
                 If System.IO.File.Exists(file) And shortName.IndexOf(".exe") = -1 Then
                     Dim shortname2 As String = shortName
                     CopieFileExecuteHTML(file, FolderDest & "\" & shortName)
-                Else
+                ElseIf Directory.Exists(file) Then
                     If Not Directory.Exists(FolderDest & "\" & shortName) Then Directory.CreateDirectory(FolderDest & "\" & shortName)
                     CopyFolderToFolder(FolderBase & "\" & shortName, FolderDest & "\" & shortName)
                 End If

@@ -8,7 +8,8 @@ Module Traduction
     ''' </summary>
     Public ParamTraduction As System.Collections.Hashtable
     ''' <summary>
-    ''' Translates the control itself and its direct children. Menus are handled three levels deep.
+    ''' Translates the control itself and its direct children. Menus are handled three levels deep;
+    ''' separators and other non-menu entries of their drop-downs are passed over.
     ''' Only one level inside a Panel is reached, covering text containers, menus and tool strips.
     ''' </summary>
     Sub traducAll(ByVal ctl As Control)
@@ -31,10 +32,10 @@ Module Traduction
                 For Each chaine As ToolStripMenuItem In MenuS.Items
                     tradControl(chaine)
 
-                    For Each chaine2 As ToolStripMenuItem In chaine.DropDownItems
+                    For Each chaine2 As ToolStripMenuItem In chaine.DropDownItems.OfType(Of ToolStripMenuItem)()
                         tradControl(chaine2)
 
-                        For Each chaine3 As ToolStripMenuItem In chaine2.DropDownItems
+                        For Each chaine3 As ToolStripMenuItem In chaine2.DropDownItems.OfType(Of ToolStripMenuItem)()
                             tradControl(chaine3)
                         Next
 
@@ -62,9 +63,9 @@ Module Traduction
 
                         For Each chaine As ToolStripMenuItem In MenuS.Items
                             tradControl(chaine)
-                            For Each chaine2 As ToolStripMenuItem In chaine.DropDownItems
+                            For Each chaine2 As ToolStripMenuItem In chaine.DropDownItems.OfType(Of ToolStripMenuItem)()
                                 tradControl(chaine2)
-                                For Each chaine3 As ToolStripMenuItem In chaine2.DropDownItems
+                                For Each chaine3 As ToolStripMenuItem In chaine2.DropDownItems.OfType(Of ToolStripMenuItem)()
                                     tradControl(chaine3)
                                 Next
                             Next

@@ -137,6 +137,9 @@ Module WriteUserFolder
         Catch ex As Exception
             MessagesErr += "3: " + ex.Message + vbCrLf
         End Try
+        If verif = True Then
+            Return True
+        End If
 
 
         Try
@@ -225,8 +228,8 @@ Module WriteUserFolder
 
 
     ''' <summary>
-    ''' Recursive version of CopieRepertoire. Matching files are overwritten on each call. Other
-    ''' entries are mirrored as folders in the destination and walked in turn.
+    ''' Recursive version of CopieRepertoire. Matching files are overwritten on each call, other
+    ''' files are passed over, and folders are mirrored in the destination and walked in turn.
     ''' </summary>
     Private Sub CompleteRepertoire(ByVal FolderBase As String, ByVal FolderDest As String)
         Dim chaine As String
@@ -241,7 +244,7 @@ Module WriteUserFolder
             If System.IO.File.Exists(chaine) = True And (sous.IndexOf(".xml") <> -1 Or sous.IndexOf(".jpg") <> -1 Or sous.IndexOf(".html") <> -1 Or sous.IndexOf(".css") <> -1 Or sous.IndexOf(".png") <> -1 Or sous.IndexOf(".gif") <> -1) Then
                 Dim AfficheFile As String = sous
                 CopieFileExecute(chaine, FolderDest + "\" + sous)
-            Else
+            ElseIf System.IO.Directory.Exists(chaine) Then
                 ' The destination subfolder must exist before recursing into it.
                 If System.IO.Directory.Exists(FolderDest + "\" + sous) = False Then
                     System.IO.Directory.CreateDirectory(FolderDest + "\" + sous)

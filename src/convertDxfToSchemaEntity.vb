@@ -43,11 +43,11 @@ Public Class convertDxfToSchemaEntity
     End Sub
 
     Public Sub chargeElements()
-        ' Each layer is loaded once because its number is appended to calqueliste as "_n". Once
-        ' "_0" (all layers) is in the list, no further load runs. Example: after loading layer 3
-        ' the list is "_3", and a second call for 3 does nothing.
-        If calqueliste.IndexOf("_" & NumCalque) = -1 And calqueliste.IndexOf("_0") = -1 Then 'system pour verifier au chargeemnt du doc DXF si on a deja chargé ce calque une seul fois
-            calqueliste &= "_" & NumCalque
+        ' Each layer is loaded once because its number is appended to calqueliste as "_n_". Once
+        ' "_0_" (all layers) is in the list, no further load runs. Example: after loading layer 3
+        ' the list is "_3_", and a second call for 3 does nothing, while 1 still loads after 11.
+        If calqueliste.IndexOf("_" & NumCalque & "_") = -1 And calqueliste.IndexOf("_0_") = -1 Then 'system pour verifier au chargeemnt du doc DXF si on a deja chargé ce calque une seul fois
+            calqueliste &= "_" & NumCalque & "_"
             ' Whatever a previous load produced is discarded here.
             objetsDXF = New CBlocDXFs
             trouveLignes() ' dessine les lignes
@@ -96,8 +96,9 @@ Public Class convertDxfToSchemaEntity
     End Sub
     Public Sub chargeFichier(ByVal fichier As String)
         videFichier()
+        Dim FichierDXF As System.IO.StreamReader = Nothing
         Try
-            Dim FichierDXF As New System.IO.StreamReader(fichier)
+            FichierDXF = New System.IO.StreamReader(fichier)
             Dim Cligne As String
             Do
                 Cligne = FichierDXF.ReadLine
@@ -106,18 +107,19 @@ Public Class convertDxfToSchemaEntity
             Loop While Not Cligne Is Nothing
             FichierDXF.Close()
         Catch ex As Exception
+            If FichierDXF IsNot Nothing Then FichierDXF.Close()
             MsgBox("Une erreur est survenue au cours de l'accès en lecture du fichier de configuration du logiciel." & vbCrLf & vbCrLf & "Veuillez vérifier l'emplacement : " & fichier, vbCritical, "Errueur lors e l'ouverture du fichier conf...")
         End Try
     End Sub
     Public Function findNumCalqueByName(ByVal nameCalque As String) As Integer
-        ' Layer names are stored in upper case, so callers pass upper-case names. Returns -1 when
-        ' the name is not found.
+        ' Layer names are stored in upper case, so callers pass upper-case names. Returns 0, the
+        ' "Tous les calques" entry that holds no colour or line type, when the name is not found.
         For t As Integer = 0 To intcalque
             If stockcalque(t) = nameCalque And stockcalque(t) <> "" Then
                 Return t
             End If
         Next
-        Return -1
+        Return 0
     End Function
     ''' <summary>
     ''' Rebuilds the layer list from the LAYER table. A "LAYER" value arms the state and the next
@@ -415,6 +417,7 @@ Public Class convertDxfToSchemaEntity
             End Select
             If CLigne.ToUpper = "CIRCLE" Then
                 If type = 2 Then type = 0
+                NumCalque = "0"
                 type = 1
             End If
         Next
@@ -449,8 +452,10 @@ Public Class convertDxfToSchemaEntity
             CLigne = CLigne.Replace("  ", " ")
             traiteBlocks(CLigne, Linc)
             ' Codes are read only after the first VERTEX, so the polyline header's own 10/20 are
-            ' not taken as a vertex.
+            ' not taken as a vertex; of the header only the colour is read.
             Select Case typex
+                Case 1
+                    If CLigneOLD = " 62" Then NumCalque = CLigne
                 Case 2
                     Select Case CLigneOLD.ToUpper ' verifier line
                         Case " 8"
@@ -476,7 +481,8 @@ Public Class convertDxfToSchemaEntity
                     End Select
             End Select
 
-            If CLigne.ToUpper = "VERTEX" Then
+            ' SEQEND closes the last vertex as a VERTEX keyword closes the one before it.
+            If CLigne.ToUpper = "VERTEX" Or (CLigne.ToUpper = "SEQEND" And typex = 2) Then
                 Select Case typex
                     Case 1
                         typex = 2
@@ -511,14 +517,14 @@ Public Class convertDxfToSchemaEntity
 
             If CLigne.ToUpper = "SEQEND" Then
                 If typex = 2 Then
-                    nbpoint = nbpoint & addPointString()
                     typex = 0
                     NumCalque = CLigne
                 End If
             End If
             If CLigne.ToUpper = "POLYLINE" Then
                 typex = 1
-                NumCalque = CLigne
+                NumCalque = "0"
+                stockvar(3) = -1 : stockvar(4) = -1
                 nbpoint = ""
             End If
 
@@ -527,7 +533,8 @@ Public Class convertDxfToSchemaEntity
     ''' <summary>
     ''' LWPOLYLINE: the vertices come as repeated 10/20 pairs inside one entity. From the second
     ''' vertex on, each " 20" joins the current point (stockvar 3, 4) to the previous one (point). A
-    ''' " 42" bulge line replaces that straight segment with the arc from functionGeo.LWBulgeCalc.
+    ''' " 42" bulge line after a vertex replaces the segment to the next vertex with the arc from
+    ''' functionGeo.LWBulgeCalc.
     ''' </summary>
     Public Sub trouveLWpolyline()
         stockvar(3) = -1 : stockvar(4) = -1
@@ -590,11 +597,22 @@ Public Class convertDxfToSchemaEntity
                                     ShapeLigne.ligneDXF = "LWPOLYLINE : ligneDXF N°" & Linc & " Couleur:" & ShapeLigne.CouleurDXF & " epaisseur:" & epaisseur
                                     ShapeLigne.epaisseur = epaisseur
 
-                                    ' Looks one line ahead in the raw array. When the next code is
-                                    ' " 42", the straight segment is left out because the bulge
-                                    ' branch adds an arc for it.
-                                    If TableauDXF(Linc + 1) = " 42" Then
-
+                                    ' A bulge read with the previous vertex belongs to the segment
+                                    ' that ends here, which becomes the arc from LWBulgeCalc.
+                                    If BulgeVal <> 0 Then
+                                        Dim poinT1 As CBlocDXF = functionGeo.LWBulgeCalc(stockvar(3), stockvar(4), stockvar(5), stockvar(6), BulgeVal)
+                                        poinT1.Block = BlockID
+                                        If Couleur = "calque" Then
+                                            poinT1.CouleurDXF = stockcouleurcalque(findNumCalqueByName(Bufferstring))
+                                        Else
+                                            poinT1.CouleurDXF = Couleur
+                                        End If
+                                        poinT1.ligneDXF = "LWPOLYLINE and Bulge : ligneDXF N°" & Linc & " Couleur:" & poinT1.CouleurDXF & " bulge Val : " & BulgeVal & poinT1.ligneDXF & "epaisseur :" & epaisseur
+                                        poinT1.epaisseur = epaisseur
+                                        ' Arcs with a radius of 1000 or more are dropped.
+                                        If poinT1.RAYON < 1000 Then
+                                            objetsDXF.Add(poinT1)
+                                        End If
                                     Else
                                         ' -1 marks a coordinate not yet read for this polyline.
                                         If stockvar(3) <> -1 And stockvar(4) <> -1 And stockvar(5) <> -1 And stockvar(6) <> -1 Then
@@ -605,6 +623,7 @@ Public Class convertDxfToSchemaEntity
 
                                 End If
                             End If
+                            BulgeVal = 0
                             point.X = stockvar(3)
                             point.Y = stockvar(4)
                             If nbSommet = 0 Then
@@ -617,23 +636,8 @@ Public Class convertDxfToSchemaEntity
 
                             If controleCalque(Bufferstring) Then
                                 encoreVal = True
+                                ' Kept for the segment to the next vertex.
                                 BulgeVal = CSng(CLigne)
-                                'systeme pour mettre a jour la derniere val dans le BULGE
-                                If encoreVal And nbSommet = 1 And stockvar(5) <> -1 Then
-                                    Dim poinT1 As CBlocDXF = functionGeo.LWBulgeCalc(stockvar(3), stockvar(4), stockvar(5), stockvar(6), BulgeVal)
-                                    poinT1.Block = BlockID
-                                    If Couleur = "calque" Then
-                                        poinT1.CouleurDXF = stockcouleurcalque(findNumCalqueByName(Bufferstring))
-                                    Else
-                                        poinT1.CouleurDXF = Couleur
-                                    End If
-                                    poinT1.ligneDXF = "LWPOLYLINE and Bulge : ligneDXF N°" & Linc & " Couleur:" & poinT1.CouleurDXF & " bulge Val : " & BulgeVal & poinT1.ligneDXF & "epaisseur :" & epaisseur
-                                    poinT1.epaisseur = epaisseur
-                                    ' Arcs with a radius of 1000 or more are dropped.
-                                    If poinT1.RAYON < 1000 Then
-                                        objetsDXF.Add(poinT1)
-                                    End If
-                                End If
                             End If
 
                         Case " 43"
@@ -656,10 +660,10 @@ Public Class convertDxfToSchemaEntity
 
             ' Checked before the "LWPOLYLINE" test below, so the previous polyline is finished,
             ' and closed if flagged, before the next one resets the state. No closing segment is
-            ' added once a bulge has been seen.
+            ' added when the last vertex carries a bulge.
             If controlEnd(CLigne) And typex <> 0 Then
                 If controleCalque(Bufferstring) Then
-                    If typex = 1 And encoreVal = False And EcartVal Then
+                    If typex = 1 And BulgeVal = 0 And EcartVal Then
                         ShapeLigne = New CBlocDXF(1)
                         If Couleur = "calque" Then
                             ShapeLigne.CouleurDXF = stockcouleurcalque(findNumCalqueByName(Bufferstring))
@@ -801,7 +805,7 @@ Public Class convertDxfToSchemaEntity
     End Sub
     ''' <summary>
     ''' Triangle or quadrilateral fills from SOLID hatches. The third boundary point writes a
-    ''' three-point shape and the fourth a four-point one. Segment holds 301 points.
+    ''' three-point shape and the fourth a four-point one. Segment starts with 301 points and grows.
     ''' </summary>
     Public Sub trouveHATCH()
         Dim un, deux, compteur3 As Integer
@@ -830,6 +834,7 @@ Public Class convertDxfToSchemaEntity
                         Bufferstring = CLigne.ToUpper
 
                     Case " 10"
+                        If un > UBound(Segment) Then ReDim Preserve Segment(un)
                         Segment(un).X = CLigne
                         deux += 1
                     Case " 20"
@@ -953,6 +958,7 @@ Public Class convertDxfToSchemaEntity
             If typex = 2 Then
                 Select Case CLigneOLD.ToUpper ' verifier line
                     Case " 10"
+                        If un > UBound(Segment) Then ReDim Preserve Segment(un)
                         Segment(un).X = CLigne
                         deux += 1
                     Case " 20"
@@ -1322,6 +1328,9 @@ Public Class convertDxfToSchemaEntity
                     CBloc.AngelDep = blocDXF.AngelDep
                     CBloc.AngelEcart = blocDXF.AngelEcart
                     CBloc.RAYON = blocDXF.RAYON
+                    CBloc.TEXTE = blocDXF.TEXTE
+                    CBloc.TexteHeight = blocDXF.TexteHeight
+                    CBloc.textsouligne = blocDXF.textsouligne
                     CBloc.CouleurDXF = blocDXF.CouleurDXF
                     CBloc.NAMEGROUPE = IdBlock
                     CBloc.epaisseur = blocDXF.epaisseur

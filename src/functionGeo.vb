@@ -496,14 +496,14 @@ Module functionGeo
             Return crc
         Else
 
-            ' clockwise (minus sign in bulge)
+            ' clockwise (minus sign in bulge): the same arc counter clockwise from Pe to Pa
 
             Dim crc As New CBlocDXF(3)
             crc.X = center.X
             crc.Y = center.Y
             crc.RAYON = rayon
-            crc.AngelDep = distanceRayon(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
-            crc.AngelEcart = distanceRayon(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
+            crc.AngelDep = distanceRayon(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
+            crc.AngelEcart = distanceRayon(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
             Return crc
         End If
 

@@ -17,13 +17,15 @@ Partial Module moduleEnregistrementDialogues
 
         Dim fileStreamXML As System.IO.StreamWriter
 
-        Dim xml As New XmlSerializer(GetType(Object))
+        Dim xml As XmlSerializer
         Try
+            xml = New XmlSerializer(Obj.GetType)
             fileStreamXML = New StreamWriter(fichier)
             xml.Serialize(fileStreamXML, Obj)
             fileStreamXML.Close()
         Catch
         Finally
+            If fileStreamXML IsNot Nothing Then fileStreamXML.Close()
             fileStreamXML = Nothing
             xml = Nothing
         End Try
@@ -42,20 +44,26 @@ Partial Module moduleEnregistrementDialogues
         fileStreamXML = New StreamReader(fichier)
         Obj = Nothing
         If fileStreamXML IsNot Nothing Then
-            Obj = DirectCast(xml.Deserialize(fileStreamXML), CEncaissement)
-            fileStreamXML.Close()
+            Try
+                Obj = DirectCast(xml.Deserialize(fileStreamXML), CEncaissement)
+            Finally
+                fileStreamXML.Close()
+            End Try
         End If
 
         Return Obj
 
     End Function
+    ''' <summary>
+    ''' The image is written as the XML of its encoded bytes, which LoadImage reads back.
+    ''' </summary>
     Public Sub EnregistrerImage(ByVal fichier As String, ByVal BmpImg As System.Drawing.Image)
         ' enregistrement.
-        Dim xml As New XmlSerializer(GetType(System.Drawing.Image))
+        Dim xml As New XmlSerializer(GetType(Byte()))
         Dim fileStreamXml As StreamWriter = Nothing
         Try
             fileStreamXml = New StreamWriter(fichier)
-            xml.Serialize(fileStreamXml, BmpImg)
+            xml.Serialize(fileStreamXml, New ImageConverter().ConvertTo(BmpImg, GetType(Byte())))
             fileStreamXml.Close()
         Catch
         Finally
@@ -69,11 +77,11 @@ Partial Module moduleEnregistrementDialogues
     ''' </summary>
     Public Function LoadImage(ByVal fichier As String) As System.Drawing.Image
         Dim ImageLoad As System.Drawing.Image
-        Dim xml As New XmlSerializer(GetType(System.Drawing.Image))
+        Dim xml As New XmlSerializer(GetType(Byte()))
         Dim fileStreamXml As StreamReader
         Try
             fileStreamXml = New StreamReader(fichier)
-            ImageLoad = DirectCast(xml.Deserialize(fileStreamXml), System.Drawing.Image)
+            ImageLoad = New ImageConverter().ConvertFrom(DirectCast(xml.Deserialize(fileStreamXml), Byte()))
             fileStreamXml.Close()
         Catch
         Finally

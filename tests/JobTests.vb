@@ -4,10 +4,18 @@ Public Class JobTests
 
     <Fact>
     Sub Start_CreatesTheUserFolders()
-        Dim f As FormP = NewPlan(Nothing)
+        Dim notes As String = Path.Combine(Application.StartupPath, "Bibliotheque", "Animaux", "notes.txt")
+        File.WriteAllText(notes, "")
+        Dim f As FormP
+        Try
+            f = NewPlan(Nothing)
+        Finally
+            File.Delete(notes)
+        End Try
         For Each d As String In {"Bibliotheque", "Files", "decompress", "Floor", "RenderHTML"}
             Assert.True(Directory.Exists(WriteUserFolder.UserFolder & "\" & d), d)
         Next
+        Assert.False(Directory.Exists(WriteUserFolder.UserFolder & "\Bibliotheque\Animaux\notes.txt"))
         Assert.True(File.Exists(WriteUserFolder.UserFolder & "\loca.txt"))
         Assert.Same(f, WriteUserFolder.FormGen)
     End Sub
@@ -49,6 +57,13 @@ Public Class JobTests
         Assert.Equal(166, titre.Width)
         Assert.Equal("Salle de jeux", titre.texte)
         Assert.True(File.Exists(UserFile("title_ba_166.png")))
+
+        ClickAt(f, 100, 50)
+        Pump(400)
+        ClickAt(f, f.toolPoints(0).X, f.toolPoints(0).Y)
+        f.BtnOverview.PerformClick()
+        Assert.False(f.PanelTitle.Visible)
+        f.CloseoverViewForm()
     End Sub
 
     <Fact>
@@ -108,10 +123,12 @@ Public Class JobTests
         f.BtnTitle.PerformClick()
         ClickAt(f, 100, 50)
         f.BaseBlocs(f.BaseBlocs.Count - 1).texte = "Accueil"
+        File.WriteAllText(UserFile("carte.exe.png"), "")
 
         Dim dossier As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "export")
         Directory.CreateDirectory(dossier)
         f.GoToFolder(dossier)
+        Assert.False(Directory.Exists(Path.Combine(dossier, "seldevik", "carte.exe.png")))
         Assert.True(File.Exists(Path.Combine(dossier, "index.html")))
         Assert.True(File.Exists(Path.Combine(dossier, "javascript", "seldevik.js")))
         Dim xml As New Xml.XmlDocument
@@ -134,6 +151,20 @@ Public Class JobTests
         Assert.Equal("Modifier l'objet", f.LabelTitreText.Text)
         Assert.Equal("Texte :", f.LabelTitre.Text)
         Assert.Equal("Fermer", f.BtnClose.Text)
+
+        Dim barre = Function()
+                        Dim m As New MenuStrip
+                        m.Items.Add(New ToolStripMenuItem("File", Nothing, New ToolStripSeparator, New ToolStripMenuItem("Save")))
+                        Return m
+                    End Function
+        Dim fenetre As New Form, panneau As New Panel
+        Dim haut As MenuStrip = barre(), dedans As MenuStrip = barre()
+        fenetre.Controls.Add(haut)
+        fenetre.Controls.Add(panneau)
+        panneau.Controls.Add(dedans)
+        traducAll(fenetre)
+        Assert.Equal("Enregistrer", CType(haut.Items(0), ToolStripMenuItem).DropDownItems(1).Text)
+        Assert.Equal("Enregistrer", CType(dedans.Items(0), ToolStripMenuItem).DropDownItems(1).Text)
     End Sub
 
     <Fact>
@@ -152,6 +183,14 @@ Public Class JobTests
         Assert.Equal(20, f.BaseBlocs.Count)
         Assert.Equal(2, f.BaseBlocs(0).TypeGeo)
         Assert.True(File.Exists(UserFile(f.BaseBlocs(19).data)))
+
+        Dim large As New FormImportDxf
+        large.Show()
+        large.loadDXF(DxfFile("0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "MURS", "62", "1", "6", "CONTINUOUS", "0", "ENDTAB", "0", "ENDSEC",
+                              "0", "SECTION", "2", "ENTITIES", "0", "LINE", "8", "MURS", "10", "0.0", "20", "0.0", "11", "10000.0", "21", "0.0", "0", "ENDSEC", "0", "EOF"))
+        large.ListeCalques.SetItemChecked(1, True)
+        large.BtnImportCalque.PerformClick()
+        Assert.True(large.BtnInstamap.Enabled)
     End Sub
 
     <Fact>
@@ -168,6 +207,11 @@ Public Class JobTests
     Sub MoveBlock_RadialMenuThenAClickDropsItElsewhere()
         Dim f As FormP = NewPlan()
         TitleWithMenu(f)
+        ClickAt(f, f.toolPoints(1).X, f.toolPoints(1).Y)
+        ClickAt(f, -200, -80, MouseButtons.Right)
+        Assert.Equal(New PointF(100, 50), New PointF(f.BaseBlocs(0).X, f.BaseBlocs(0).Y))
+        ClickAt(f, 100, 50)
+        Pump(400)
         ClickAt(f, f.toolPoints(1).X, f.toolPoints(1).Y)
         Assert.Equal(0, f.BaseBlocs.Count)
         Assert.Equal(3, f.outil)
@@ -196,6 +240,9 @@ Public Class JobTests
         Raise(f.Ecran, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 350, 330, 0))
         Assert.Equal(New PointF(depart.X + 50, depart.Y + 30), f.origine)
         Assert.Equal(-f.origine.X, f.TempRender.X)
+        Dim ancien As Image = f.TempRender.dataFile
+        f.calculRender()
+        Assert.Throws(Of ArgumentException)(Function() ancien.Width)
 
         Raise(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
         Assert.Equal(1 / 1.15F, f.zoom, 3)

@@ -221,6 +221,36 @@ Public Class RuleTests
         Dim polyligne As List(Of CBlocDXF) = Trouve(s, Function(b) b.ligneDXF.StartsWith("LWPOLYLINE"))
         Assert.Equal(4, polyligne.Count)
         Assert.Single(Trouve(s, Function(b) b.TypeGeo = 1 AndAlso b.X = 0 AndAlso b.Y = 60 AndAlso b.X1 = 0 AndAlso b.Y1 = 80))
+        s = LoadDxf(11)
+        s.changeNumCalque(1)
+        s.chargeElements()
+        Assert.NotEmpty(Trouve(s, Function(b) b.calque = "MURS" AndAlso b.Block = ""))
+    End Sub
+
+    <Fact>
+    Sub DxfReader_PolylinesCirclesUnlistedLayerHatchAndBlockText()
+        NewPlan()
+        Dim codes As New List(Of String) From {"0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "MURS", "62", "1", "6", "CONTINUOUS", "0", "ENDTAB", "0", "ENDSEC",
+            "0", "SECTION", "2", "BLOCKS", "0", "BLOCK", "8", "0", "2", "ETIQ", "10", "0.0", "20", "0.0", "0", "MTEXT", "8", "MURS", "10", "1.0", "20", "2.0", "40", "2.5", "41", "30.0", "1", "Porte", "0", "ENDBLK", "0", "ENDSEC",
+            "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "MURS", "62", "5", "66", "1",
+            "0", "VERTEX", "8", "MURS", "10", "0.0", "20", "0.0", "0", "VERTEX", "8", "MURS", "10", "10.0", "20", "0.0", "0", "VERTEX", "8", "MURS", "10", "10.0", "20", "10.0", "0", "SEQEND",
+            "0", "POLYLINE", "8", "MURS", "66", "1", "0", "VERTEX", "8", "MURS", "10", "20.0", "20", "0.0", "0", "VERTEX", "8", "MURS", "10", "30.0", "20", "0.0", "0", "SEQEND",
+            "0", "CIRCLE", "8", "MURS", "62", "3", "10", "100.0", "20", "0.0", "40", "5.0", "0", "CIRCLE", "8", "MURS", "10", "120.0", "20", "0.0", "40", "5.0",
+            "0", "LINE", "8", "DIVERS", "10", "0.0", "20", "50.0", "11", "10.0", "21", "50.0", "0", "INSERT", "8", "MURS", "2", "ETIQ", "10", "100.0", "20", "50.0",
+            "0", "HATCH", "8", "MURS", "2", "SOLID", "70", "1", "91", "1", "92", "2", "93", "302"}
+        For i As Integer = 0 To 301
+            codes.AddRange({"10", i & ".0", "20", "0.0"})
+        Next
+        codes.AddRange({"0", "ENDSEC", "0", "EOF"})
+        Dim s As convertDxfToSchemaEntity = LoadDxf(0, DxfFile(codes.ToArray()))
+        Dim segments = Trouve(s, Function(b) b.ligneDXF.StartsWith("VERTEX")).Select(Function(b) b.X & "," & b.Y & "," & b.X1 & "," & b.Y1 & ":" & b.CouleurDXF)
+        Assert.Equal({"10,0,0,0:5", "10,10,10,0:5", "30,0,20,0:0"}, segments)
+        Assert.Equal({"3", "0"}, Trouve(s, Function(b) b.TypeGeo = 2).Select(Function(b) b.CouleurDXF))
+        Assert.Equal("0", Trouve(s, Function(b) b.calque = "DIVERS").Single().CouleurDXF)
+        Assert.Equal(301, s.BaseHatchs(0).baseentity.Count)
+        Dim texte As CBlocDXF = Trouve(s, Function(b) b.NAMEGROUPE = "ETIQ" AndAlso b.TypeGeo = 5).Single()
+        Assert.Equal("Porte", texte.TEXTE)
+        Assert.Equal(3.0F, texte.TexteHeight)
     End Sub
 
     <Fact>
@@ -229,6 +259,7 @@ Public Class RuleTests
         Dim s As convertDxfToSchemaEntity = LoadDxf(2)
         Dim arc As CBlocDXF = Trouve(s, Function(b) b.ligneDXF.StartsWith("LWPOLYLINE and Bulge")).Single()
         Assert.Equal(New Single() {60, 60, 10}, New Single() {arc.X, arc.Y, arc.RAYON})
+        Assert.Equal(New PointF(60, 50), arc.ExtremMilieu)
         Assert.Empty(Trouve(s, Function(b) b.TypeGeo = 1 AndAlso b.Y = 60 AndAlso b.Y1 = 60))
     End Sub
 
@@ -253,6 +284,36 @@ Public Class RuleTests
             Assert.Equal(2, CInt(arc.trouveG2G3(arc.Extrem2)))
             Assert.Equal(0, CInt(arc.trouveG2G3(New PointF(5, 5))))
         Next
+    End Sub
+
+    <Fact>
+    Sub ArcHits_QuarterFromNinetyChordsAlongTheArcAndKeysWithAngles()
+        For Each arc As Object In New Object() {New CBlocDXF(3), New CEntity(3)}
+            arc.RAYON = 10
+            arc.AngelEcart = 90
+            arc.AngelDep = 90
+            Assert.True(arc.MouseOnAngle(New PointF(-5, -5)))
+            arc.AngelDep = 270
+            Assert.False(arc.MouseOnAngle(New PointF(5, -5)))
+            Assert.False(arc.MouseOnArc(New PointF(4, 5.5)))
+            Assert.True(arc.MouseOnArc(New PointF(5.2, 8.5)))
+        Next
+        Dim quart As New CBlocDXF(3), autre As New CBlocDXF(3), cercle As New CBlocDXF(2)
+        quart.RAYON = 10
+        autre.RAYON = 10
+        autre.AngelDep = 90
+        cercle.RAYON = 10
+        Assert.NotEqual(quart.ID, autre.ID)
+        Assert.NotEqual("", cercle.ID)
+    End Sub
+
+    <Fact>
+    Sub MouseOnLine_KeepsItsToleranceAboveZoomTwenty()
+        Dim ligne As New CEntity(1)
+        ligne.X = 100 : ligne.Y = 0 : ligne.X1 = 100 : ligne.Y1 = 50
+        Assert.False(ligne.MouseOnLine(New PointF(300, 20), 25))
+        Assert.False(ligne.MouseOnLine(100, 0, 100, 50, New PointF(300, 20), 25))
+        Assert.True(ligne.MouseOnLine(New PointF(100.2, 20), 25))
     End Sub
 
     <Fact>
@@ -282,8 +343,22 @@ Public Class RuleTests
         Assert.Equal(0.0, CDbl(agl2L(0, 0)))
         Dim arc As CBlocDXF = LWBulgeCalc(New PointF(0, 0), New PointF(2, 0), 1)
         Assert.Equal(New Single() {1, 0, 1}, New Single() {arc.X, arc.Y, arc.RAYON})
+        arc = LWBulgeCalc(New PointF(0, 0), New PointF(2, 0), -1)
+        Assert.Equal(New Single() {360, 180}, New Single() {arc.AngelDep, arc.AngelEcart})
         arc = LWBulgeCalc(70, 60, 50, 60, 1.0)
         Assert.Equal(New Single() {60, 60, 10}, New Single() {arc.X, arc.Y, arc.RAYON})
+    End Sub
+
+    <Fact>
+    Sub EnregistrerDiaAndImage_ReadBackWhatTheyWrite()
+        Dim dossier As String = Path.Combine(Path.GetTempPath(), "seldevik_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dossier)
+        enregistrerDia(Path.Combine(dossier, "dia.xml"), New CEncaissement)
+        Assert.NotNull(LoadDia(Path.Combine(dossier, "dia.xml")))
+        Using bmp As New Bitmap(3, 2)
+            EnregistrerImage(Path.Combine(dossier, "image.xml"), bmp)
+        End Using
+        Assert.Equal(New Size(3, 2), LoadImage(Path.Combine(dossier, "image.xml")).Size)
     End Sub
 
     <Fact>

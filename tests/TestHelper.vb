@@ -69,15 +69,30 @@ Module TestHelper
     ''' <summary>
     ''' Reads the test drawing as FormImportDxf does and loads the layer numbered calque (0 for all).
     ''' </summary>
-    Function LoadDxf(ByVal calque As Integer) As convertDxfToSchemaEntity
+    Function LoadDxf(ByVal calque As Integer, Optional ByVal fichier As String = Nothing) As convertDxfToSchemaEntity
         Dim s As New convertDxfToSchemaEntity
         s.FImportDXF = New FormImportDxf
         s.FImportDXF.ProgressBar1.Maximum = 5000
-        s.chargeFichier(TestDxf())
+        s.chargeFichier(If(fichier, TestDxf()))
         s.trouveCalques(New ListBox)
         s.changeNumCalque(calque)
         s.chargeElements()
         Return s
+    End Function
+
+    ''' <summary>
+    ''' Writes a DXF file of group code and value pairs, with the codes right-aligned on three
+    ''' characters as drawing programs write them.
+    ''' </summary>
+    Function DxfFile(ByVal ParamArray paires() As String) As String
+        Dim fichier As String = Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "dessin.dxf")
+        Dim lignes As New List(Of String)
+        For i As Integer = 0 To paires.Length - 2 Step 2
+            lignes.Add(paires(i).PadLeft(3))
+            lignes.Add(paires(i + 1))
+        Next
+        File.WriteAllLines(fichier, lignes)
+        Return fichier
     End Function
 
     ''' <summary>
