@@ -113,7 +113,7 @@ Public Class convertDxfToSchemaEntity
     End Sub
     Public Function findNumCalqueByName(ByVal nameCalque As String) As Integer
         ' Layer names are stored in upper case, so callers pass upper-case names. Returns 0, the
-        ' "Tous les calques" entry that holds no colour or line type, when the name is not found.
+        ' "Tous les calques" entry with no colour and an empty line type, when the name is not found.
         For t As Integer = 0 To intcalque
             If stockcalque(t) = nameCalque And stockcalque(t) <> "" Then
                 Return t
@@ -132,6 +132,7 @@ Public Class convertDxfToSchemaEntity
         ListeCalques.Items.Add("Tous les calques")
         intcalque = 0
         stockcalque(intcalque) = "Tous les calques"
+        stocktypeTraitcalque(intcalque) = ""
         Dim type As Short
         Dim CLigne As String = ""
         For Linc As Integer = 0 To Lcount - 2
