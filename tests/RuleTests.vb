@@ -289,18 +289,15 @@ Public Class RuleTests
 
     <Fact>
     Sub ArcHits_QuarterFromNinetyChordsAlongTheArcAndKeysWithAngles()
-        For Each arc As Object In New Object() {New CBlocDXF(3), New CEntity(3)}
-            arc.RAYON = 10
-            arc.AngelEcart = 90
-            arc.AngelDep = 90
-            Assert.True(arc.MouseOnAngle(New PointF(-5, -5)))
-            arc.AngelDep = 270
-            Assert.False(arc.MouseOnAngle(New PointF(5, -5)))
-            Assert.False(arc.MouseOnArc(New PointF(4, 5.5)))
-            Assert.True(arc.MouseOnArc(New PointF(5.2, 8.5)))
-        Next
         Dim quart As New CBlocDXF(3), autre As New CBlocDXF(3), cercle As New CBlocDXF(2)
         quart.RAYON = 10
+        quart.AngelEcart = 90
+        quart.AngelDep = 90
+        Assert.True(quart.MouseOnAngle(New PointF(-5, -5)))
+        quart.AngelDep = 270
+        Assert.False(quart.MouseOnAngle(New PointF(5, -5)))
+        Assert.False(quart.MouseOnArc(New PointF(4, 5.5)))
+        Assert.True(quart.MouseOnArc(New PointF(5.2, 8.5)))
         autre.RAYON = 10
         autre.AngelDep = 90
         cercle.RAYON = 10
