@@ -552,7 +552,6 @@ Public Class convertDxfToSchemaEntity
         Dim point As System.Drawing.PointF
         nbpoint = ""
         Bufferstring = ""
-        Dim encoreVal As Boolean = False
         Dim BulgeVal As Double = 0
         CLigne = ""
 
@@ -636,7 +635,6 @@ Public Class convertDxfToSchemaEntity
                         Case " 42"
 
                             If controleCalque(Bufferstring) Then
-                                encoreVal = True
                                 ' Kept for the segment to the next vertex.
                                 BulgeVal = CSng(CLigne)
                             End If
@@ -688,7 +686,6 @@ Public Class convertDxfToSchemaEntity
             If CLigne.ToUpper = "LWPOLYLINE" Then
                 stockvar(3) = -1 : stockvar(4) = -1
                 stockvar(5) = -1 : stockvar(6) = -1
-                encoreVal = False
                 BulgeVal = 0
                 typex = 1
                 nbSommet = 0
