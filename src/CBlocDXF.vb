@@ -378,7 +378,7 @@ Public Class CBlocDXF
         Set(ByVal value As PointF)
             Dim angel As Double
             angel = _AngelDep
-            _AngelDep = 360 - distanceRayon(value.X, value.Y, _X, _Y, 0) * degrées
+            _AngelDep = 360 - angleDirection(value.X, value.Y, _X, _Y, 0) * degrées
             ' The sweep grows by old start minus new start, so the end stays put: start 30, sweep
             ' 90, new start 10 gives sweep 110, end still 120.
             _AngelEcart += (angel - _AngelDep)
@@ -407,7 +407,7 @@ Public Class CBlocDXF
 
         Set(ByVal value As PointF)
             Dim angel As Single
-            angel = 360 - distanceRayon(value.X, value.Y, _X, _Y, 0) * degrées
+            angel = 360 - angleDirection(value.X, value.Y, _X, _Y, 0) * degrées
             If angel < 0 Then
                
                 ' Only a negative angle is wrapped, so the new end falls back into range before
@@ -556,7 +556,7 @@ Public Class CBlocDXF
     Public Function MouseOnAngle(ByVal M As PointF) As Boolean
 
         Dim ang As Single
-        ang = distanceRayon(M.X, M.Y, X, Y, 0) * degrées
+        ang = angleDirection(M.X, M.Y, X, Y, 0) * degrées
         ' Only 90-degree sweeps starting at 0, 90, 180 or 270 are tested; every other arc gives
         ' False. Bounds are strict.
         If Math.Round(_AngelDep) = 0 And Math.Round(_AngelEcart) = 90 Then
@@ -589,7 +589,7 @@ Public Class CBlocDXF
         ' end returns 0, the Integer default.
         If Extrem1.X = p.X And Extrem1.Y = p.Y Then
             If AngelEcart > 0 Then
-                Return IDTool.Arc2Clock 'G3 clock
+                Return IDTool.Arc2CounterClockWise 'G3
             Else
                 Return IDTool.Arc2ClockWise 'G2
             End If
@@ -599,7 +599,7 @@ Public Class CBlocDXF
             If AngelEcart > 0 Then
                 Return IDTool.Arc2ClockWise 'G2
             Else
-                Return IDTool.Arc2Clock 'G3 clock
+                Return IDTool.Arc2CounterClockWise 'G3
             End If
         End If
 
@@ -612,7 +612,7 @@ Public Class CBlocDXF
         Get
             Dim ang As Single
             ' Angle2 swaps the argument order; neither multiplies by degrées as the arc code does.
-            ang = distanceRayon(X, Y, X1, Y1, 0)
+            ang = angleDirection(X, Y, X1, Y1, 0)
             Return ang
         End Get
     End Property
@@ -621,7 +621,7 @@ Public Class CBlocDXF
 
         Get
             Dim ang As Single
-            ang = distanceRayon(X1, Y1, X, Y, 0)
+            ang = angleDirection(X1, Y1, X, Y, 0)
             Return ang
         End Get
     End Property

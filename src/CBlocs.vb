@@ -34,10 +34,10 @@ Public Class CBlocs
     ''' </summary>
     Public Sub Remove(ByVal ID As String)
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.ID = ID Then
+            bloc = _Entitys.Item(i)
+            If bloc.ID = ID Then
                 _Entitys.RemoveAt(i)
                 Exit Sub
             End If
@@ -50,10 +50,10 @@ Public Class CBlocs
     ''' </summary>
     Public Sub RemoveBySelect(ByVal a As Integer)
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.isSelect = True Then
+            bloc = _Entitys.Item(i)
+            If bloc.isSelect = True Then
                 _Entitys.RemoveAt(i)
                 RemoveBySelect(a)
                 Exit Sub
@@ -67,10 +67,10 @@ Public Class CBlocs
     ''' </summary>
     Public Sub RemoveAllFond()
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.TypeGeo = 2 Then
+            bloc = _Entitys.Item(i)
+            If bloc.TypeGeo = 2 Then
                 _Entitys.RemoveAt(i)
                 RemoveAllFond()
                 Exit Sub
@@ -80,14 +80,14 @@ Public Class CBlocs
 
     Public Function getByID(ByVal ID_obj As String) As Cbloc
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         Dim retour As Cbloc = Nothing
         ' The loop never stops early, so when IDs repeat the last match wins. Returns Nothing when
         ' no block matches.
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.ID = ID_obj Then
-                retour = CDim
+            bloc = _Entitys.Item(i)
+            If bloc.ID = ID_obj Then
+                retour = bloc
             End If
         Next
         Return retour
@@ -96,10 +96,10 @@ Public Class CBlocs
 
     Public Sub deSelect()
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            CDim.isSelect = False
+            bloc = _Entitys.Item(i)
+            bloc.isSelect = False
         Next
     End Sub
 
@@ -142,19 +142,19 @@ Public Class CBlocs
         i = 0
         'dessiner les fonds en premier
         For i = 0 To _Entitys.Count - 1
-            Dim CDim As Cbloc = _Entitys.Item(i)
-            If CDim.TypeGeo = 2 Then
-                CDim.Paint(g, Origine, zoom)
+            Dim bloc As Cbloc = _Entitys.Item(i)
+            If bloc.TypeGeo = 2 Then
+                bloc.Paint(g, Origine, zoom)
             End If
         Next
         'trier par Y et dessiner images
         ' depuis la fin
         For i = 0 To _Entitys.Count - 1
-            Dim CDim As Cbloc = _Entitys.Item(i)
-            If CDim.Y >= 0 Then
+            Dim bloc As Cbloc = _Entitys.Item(i)
+            If bloc.Y >= 0 Then
                 ' Keys are compared as strings, so the Y part is zero-padded to keep string order
                 ' equal to numeric order. The ID keeps the keys of blocks at the same Y distinct.
-                l.Add(FormatY(CDim.Y) & ";" & CDim.ID)
+                l.Add(FormatY(bloc.Y) & ";" & bloc.ID)
             End If
         Next
         l.Sort()
@@ -164,11 +164,11 @@ Public Class CBlocs
         i = 0
         For Each tri As Object In l
             For i = 0 To _Entitys.Count - 1
-                Dim CDim As Cbloc = _Entitys.Item(i)
+                Dim bloc As Cbloc = _Entitys.Item(i)
                 ' Each key is mapped back to its block by scanning the whole list, so this costs
                 ' blocks squared.
-                If tri = (FormatY(CDim.Y) & ";" & CDim.ID) Then
-                    C = CDim
+                If tri = (FormatY(bloc.Y) & ";" & bloc.ID) Then
+                    C = bloc
                     blocsPositifs.Add(C)
                 End If
             Next
@@ -176,9 +176,9 @@ Public Class CBlocs
 
         i = 0
         For i = 0 To blocsPositifs.Count - 1
-            Dim CDim As Cbloc = blocsPositifs.item(i)
-            If CDim.TypeGeo = 1 Then
-                CDim.Paint(g, Origine, zoom)
+            Dim bloc As Cbloc = blocsPositifs.item(i)
+            If bloc.TypeGeo = 1 Then
+                bloc.Paint(g, Origine, zoom)
             End If
         Next
 
@@ -189,9 +189,9 @@ Public Class CBlocs
         blocsNegatifs = New CBlocs
         l = New ArrayList
         For i = 0 To _Entitys.Count - 1
-            Dim CDim As Cbloc = _Entitys.Item(i)
-            If CDim.Y < 0 Then
-                l.Add(FormatY(CDim.Y) & ";" & CDim.ID)
+            Dim bloc As Cbloc = _Entitys.Item(i)
+            If bloc.Y < 0 Then
+                l.Add(FormatY(bloc.Y) & ";" & bloc.ID)
             End If
         Next
         ' Negative Y blocks are not reversed and are drawn in ascending key order.
@@ -199,34 +199,34 @@ Public Class CBlocs
         i = 0
         For Each tri As Object In l
             For i = 0 To _Entitys.Count - 1
-                Dim CDim As Cbloc = _Entitys.Item(i)
-                If tri = (FormatY(CDim.Y) & ";" & CDim.ID) Then
-                    C = CDim
+                Dim bloc As Cbloc = _Entitys.Item(i)
+                If tri = (FormatY(bloc.Y) & ";" & bloc.ID) Then
+                    C = bloc
                     blocsNegatifs.Add(C)
                 End If
             Next
         Next
         i = 0
         For i = 0 To blocsNegatifs.Count - 1
-            Dim CDim As Cbloc = blocsNegatifs.item(i)
-            If CDim.TypeGeo = 1 Then
-                CDim.Paint(g, Origine, zoom)
+            Dim bloc As Cbloc = blocsNegatifs.item(i)
+            If bloc.TypeGeo = 1 Then
+                bloc.Paint(g, Origine, zoom)
             End If
         Next
 
         i = 0
         For i = 0 To blocsNegatifs.Count - 1
-            Dim CDim As Cbloc = blocsNegatifs.item(i)
-            If CDim.TypeGeo = 10 Then
-                CDim.Paint(g, Origine, zoom)
+            Dim bloc As Cbloc = blocsNegatifs.item(i)
+            If bloc.TypeGeo = 10 Then
+                bloc.Paint(g, Origine, zoom)
             End If
         Next
 
         i = 0
         For i = 0 To blocsPositifs.Count - 1
-            Dim CDim As Cbloc = blocsPositifs.item(i)
-            If CDim.TypeGeo = 10 Then
-                CDim.Paint(g, Origine, zoom)
+            Dim bloc As Cbloc = blocsPositifs.item(i)
+            If bloc.TypeGeo = 10 Then
+                bloc.Paint(g, Origine, zoom)
             End If
         Next
     End Sub
@@ -264,14 +264,14 @@ Public Class CBlocs
 
     Public Function MinX(Optional ByVal dec As Integer = 5) As Single
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         ' The seed is also the result for an empty list. It caps the result, so no block can make
         ' it exceed 10000.
         Dim retour As Single = 10000
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.MinX(dec) < retour Then
-                retour = CDim.MinX(dec)
+            bloc = _Entitys.Item(i)
+            If bloc.MinX(dec) < retour Then
+                retour = bloc.MinX(dec)
             End If
         Next
         Return retour
@@ -279,12 +279,12 @@ Public Class CBlocs
 
     Public Function MinY(Optional ByVal dec As Integer = 5) As Single
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         Dim retour As Single = 10000
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.MinY(dec) < retour Then
-                retour = CDim.MinY(dec)
+            bloc = _Entitys.Item(i)
+            If bloc.MinY(dec) < retour Then
+                retour = bloc.MinY(dec)
             End If
         Next
         Return retour
@@ -292,13 +292,13 @@ Public Class CBlocs
 
     Public Function MaxX(Optional ByVal dec As Integer = 5) As Single
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         ' Mirror of MinX: an empty list gives -10000.
         Dim retour As Single = -10000
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.MaxX(dec) > retour Then
-                retour = CDim.MaxX(dec)
+            bloc = _Entitys.Item(i)
+            If bloc.MaxX(dec) > retour Then
+                retour = bloc.MaxX(dec)
             End If
         Next
         Return retour
@@ -306,12 +306,12 @@ Public Class CBlocs
 
     Public Function MaxY(Optional ByVal dec As Integer = 5) As Single
         Dim i As Integer
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         Dim retour As Single = -10000
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.MaxY(dec) > retour Then
-                retour = CDim.MaxY(dec)
+            bloc = _Entitys.Item(i)
+            If bloc.MaxY(dec) > retour Then
+                retour = bloc.MaxY(dec)
             End If
         Next
         Return retour
@@ -325,13 +325,13 @@ Public Class CBlocs
     Public Function EntityClickDown(ByVal M As PointF, ByVal zoom As Single) As Boolean
         Dim i As Integer
         Dim retour As Boolean = False
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.TypeGeo = 1 Or CDim.TypeGeo = 10 Then
-                If CDim.MouseOnBloc(M) Then
-                    CDim.isSelect = True
-                    LastIntTouch = CDim.ID
+            bloc = _Entitys.Item(i)
+            If bloc.TypeGeo = 1 Or bloc.TypeGeo = 10 Then
+                If bloc.MouseOnBloc(M) Then
+                    bloc.isSelect = True
+                    LastIntTouch = bloc.ID
                     Return True
                 End If
             End If
@@ -345,12 +345,12 @@ Public Class CBlocs
     Public Function EntityOnMove(ByVal M As PointF, ByVal zoom As Single) As String
         Dim i As Integer
         Dim retour As Boolean = False
-        Dim CDim As Cbloc
+        Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
-            CDim = _Entitys.Item(i)
-            If CDim.TypeGeo = 1 Or CDim.TypeGeo = 10 Then
-                If CDim.MouseOnBlocApproche(M) Then
-                    Return CDim.ID
+            bloc = _Entitys.Item(i)
+            If bloc.TypeGeo = 1 Or bloc.TypeGeo = 10 Then
+                If bloc.MouseOnBlocApproche(M) Then
+                    Return bloc.ID
                 End If
             End If
         Next

@@ -888,7 +888,7 @@ Public Class CEntity
             ' change. Example: AngelDep 30, AngelEcart 90 (end 120); a new AngelDep of 20 gives
             ' AngelEcart 100, so the end stays at 120.
             Dim autreAngle As Double = _AngelDep
-            _AngelDep = 360 - functionGeo.distanceRayon(p.X, p.Y, _X, _Y, 0) * functionGeo.degrées
+            _AngelDep = 360 - functionGeo.angleDirection(p.X, p.Y, _X, _Y, 0) * functionGeo.degrées
             _AngelEcart += autreAngle - _AngelDep
 
         End Set
@@ -913,7 +913,7 @@ Public Class CEntity
             Dim ang As Single
             ' Only one wrap is applied, so AngelEcart can come out negative. Example: AngelDep 300
             ' and an end angle of 30 give -270. trouveG2G3 reads that sign.
-            ang = 360 - (functionGeo.distanceRayon(p.X, p.Y, _X, _Y, 0) * functionGeo.degrées)
+            ang = 360 - (functionGeo.angleDirection(p.X, p.Y, _X, _Y, 0) * functionGeo.degrées)
             If ang < 0 Then ang = ang + 360
             _AngelEcart = ang - _AngelDep
 
@@ -1080,7 +1080,7 @@ Public Class CEntity
 
     Function MouseOnAngle(ByVal M As PointF) As Boolean
 
-        Dim ang As Single = functionGeo.distanceRayon(M.X, M.Y, Me.X, Me.Y, 0) * functionGeo.degrées
+        Dim ang As Single = functionGeo.angleDirection(M.X, M.Y, Me.X, Me.Y, 0) * functionGeo.degrées
 
         ' Only quarter arcs (rounded AngelEcart 90) that start at 0, 90, 180 or 270 are
         ' recognised. The angle bounds are open, and any other arc returns False.
@@ -1132,13 +1132,13 @@ Public Class CEntity
 
     ReadOnly Property Angle1() As Single
         Get
-            Return functionGeo.distanceRayon(X, Y, X1, Y1, 0)
+            Return functionGeo.angleDirection(X, Y, X1, Y1, 0)
 
         End Get
     End Property
     ReadOnly Property Angle2() As Single
         Get
-            Return functionGeo.distanceRayon(X1, Y1, X, Y, 0)
+            Return functionGeo.angleDirection(X1, Y1, X, Y, 0)
 
         End Get
     End Property

@@ -132,17 +132,17 @@ Public Class FormP
     End Sub
 
     ''' <summary>
-    ''' Despite its name, ptsEcran is a world point. Only RectangleZoom changes here, and
+    ''' ptsMonde is a world point. Only RectangleZoom changes here, and
     ''' zoom_normal must follow to apply it.
     ''' </summary>
-    Public Sub Effectue_zoom_global(ByVal ptsEcran As PointF, ByVal fe As FormP, ByVal coef As Single)
+    Public Sub Effectue_zoom_global(ByVal ptsMonde As PointF, ByVal fe As FormP, ByVal coef As Single)
         'effetue le zoom sans repositionner l'Origine
         Dim w As Single = fe.Ecran.Width / fe.zoom
         Dim h As Single = fe.Ecran.Height / fe.zoom
         w = w * coef
         h = h * coef
-        RectangleZoom.X = ptsEcran.X - w / 2
-        RectangleZoom.Y = ptsEcran.Y - h / 2
+        RectangleZoom.X = ptsMonde.X - w / 2
+        RectangleZoom.Y = ptsMonde.Y - h / 2
         RectangleZoom.Y = RectangleZoom.Y
         RectangleZoom.Width = w
         RectangleZoom.Height = h
@@ -154,7 +154,7 @@ Public Class FormP
     ''' 1.15, the width is 984.4 and the new zoom is about 0.87. The origin puts the rectangle's
     ''' left edge at screen x 0 and its top edge (Y + Height) at screen y 0.
     ''' </summary>
-    Public Sub zoom_normal(ByVal ptsEcran As PointF, ByVal fe As FormP)
+    Public Sub zoom_normal(ByVal ptsMonde As PointF, ByVal fe As FormP)
         'effetue le zoom et repositionne l'Origine pour que le zoom soit zentré sur le centre écran
         Dim newzoom As Single = fe.Ecran.Width / RectangleZoom.Width
         fe.zoom = newzoom
@@ -603,7 +603,7 @@ Public Class FormP
         End If
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOverview.Click
+    Private Sub BtnOverview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOverview.Click
         menuBlocs = Nothing
         PanelTitle.Visible = False
         ' The plan XML is written before the overview opens.

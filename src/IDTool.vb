@@ -3,5 +3,5 @@
 ''' </summary>
 Public Enum IDTool
     Arc2ClockWise = 2
-    Arc2Clock = 3
+    Arc2CounterClockWise = 3
 End Enum

@@ -24,8 +24,7 @@ Public Class convertDxfToSchemaEntity
 
     Private nbpoint As String
     ''' <summary>
-    ''' Index into stockcalque of the selected layer; 0 means every layer. Several finders declare a
-    ''' local NumCalque that hides this field and holds a colour instead.
+    ''' Index into stockcalque of the selected layer; 0 means every layer.
     ''' </summary>
     Dim NumCalque As Integer
     ''' <summary>
@@ -136,7 +135,7 @@ Public Class convertDxfToSchemaEntity
         Dim type As Short
         Dim CLigne As String = ""
         For Linc As Integer = 0 To Lcount - 2
-            Dim CigneOLD As String = CLigne
+            Dim CLigneOLD As String = CLigne
             Try
                 ' Points become the culture's decimal separator so the value converts to a number
                 ' under any language. A Nothing line past the end of the file becomes empty.
@@ -154,7 +153,7 @@ Public Class convertDxfToSchemaEntity
                     ' Collapses double spaces so right-aligned codes compare with one leading
                     ' space: "  2" becomes " 2", while " 62" stays " 62".
                     CLigne = CLigne.Replace("  ", " ")
-                    Select Case CigneOLD.ToUpper
+                    Select Case CLigneOLD.ToUpper
                         Case " 2"
                             If Trim(CLigne) <> "" Then
                                 intcalque += 1
@@ -190,9 +189,8 @@ Public Class convertDxfToSchemaEntity
         stockvar(5) = -1 : stockvar(6) = -1
         Dim un As Integer
         Dim type As Short
-        ' Local colour that hides the NumCalque field; "calque" means the layer colour is taken
-        ' from stockcouleurcalque. controleCalque still reads the field.
-        Dim NumCalque As String = "calque"
+        ' "calque" means the layer colour is taken from stockcouleurcalque.
+        Dim Couleur As String = "calque"
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -236,11 +234,11 @@ Public Class convertDxfToSchemaEntity
                             If controleCalque(Bufferstring) Then
                                 If type = 2 Then
 
-                                    If NumCalque = "calque" Then
+                                    If Couleur = "calque" Then
                                         Dim Calque As Integer = findNumCalqueByName(Bufferstring)
                                         ShapeDxf1.CouleurDXF = stockcouleurcalque(Calque)
                                     Else
-                                        ShapeDxf1.CouleurDXF = NumCalque
+                                        ShapeDxf1.CouleurDXF = Couleur
                                     End If
 
 
@@ -266,7 +264,7 @@ Public Class convertDxfToSchemaEntity
                         Case " 6"
                             typetypex = CLigne.Trim.ToLower
                         Case " 62"
-                            NumCalque = CLigne.Trim
+                            Couleur = CLigne.Trim
                         Case " 48"
                             ShapeDxf1.epaisseur = CLigne
                     End Select
@@ -277,7 +275,7 @@ Public Class convertDxfToSchemaEntity
             ' Resets colour and line type to "by layer" for every new LINE.
             If CLigne.ToUpper = "LINE" Then
                 type = 1
-                NumCalque = "calque"
+                Couleur = "calque"
                 typetypex = "calque"
             End If
         Next
@@ -294,7 +292,7 @@ Public Class convertDxfToSchemaEntity
         Dim type As Short
         ' Local colour text that hides the field. Arcs without a 62 code get "0", not the layer
         ' colour.
-        Dim NumCalque As String = "0"
+        Dim Couleur As String = "0"
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -331,7 +329,7 @@ Public Class convertDxfToSchemaEntity
                             If type = 2 Then
                                 If controleCalque(Bufferstring) Then
 
-                                    ShapeArc.CouleurDXF = NumCalque
+                                    ShapeArc.CouleurDXF = Couleur
                                     ShapeArc.ligneDXF = "ARC : ligneDXF N°" & Linc & " X :" & ShapeArc.X & " Y :" & ShapeArc.Y
                                     ShapeArc.AngelEcart = calculAngleEcart(stockvar(6), stockvar(7))
                                     ShapeArc.AngelDep = calculAngleDep(stockvar(6), stockvar(7), ShapeArc.AngelEcart)
@@ -347,7 +345,7 @@ Public Class convertDxfToSchemaEntity
                             End If
 
                         Case " 62"
-                            NumCalque = CLigne.Trim
+                            Couleur = CLigne.Trim
                         Case " 48"
                             ShapeArc.SCALE = CLigne
 
@@ -357,7 +355,7 @@ Public Class convertDxfToSchemaEntity
             End Select
             If CLigne.ToUpper = "ARC" Then
                 If type = 2 Then type = 0
-                NumCalque = "0"
+                Couleur = "0"
                 type = 1
             End If
         Next
@@ -369,7 +367,7 @@ Public Class convertDxfToSchemaEntity
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
         Dim type As Short
-        Dim NumCalque As String = "0"
+        Dim Couleur As String = "0"
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -404,21 +402,21 @@ Public Class convertDxfToSchemaEntity
                                 If controleCalque(Bufferstring) Then
 
                                     ShapeCercle.Block = BlockID
-                                    ShapeCercle.CouleurDXF = NumCalque
+                                    ShapeCercle.CouleurDXF = Couleur
                                     ShapeCercle.ligneDXF = "CIRCLE : ligneDXF N°" & Linc
                                     objetsDXF.Add(ShapeCercle)
                                 End If
                                 type = 0
                             End If
                         Case " 62"
-                            NumCalque = CLigne.Trim
+                            Couleur = CLigne.Trim
                     End Select
                 Case Else
 
             End Select
             If CLigne.ToUpper = "CIRCLE" Then
                 If type = 2 Then type = 0
-                NumCalque = "0"
+                Couleur = "0"
                 type = 1
             End If
         Next
@@ -445,7 +443,7 @@ Public Class convertDxfToSchemaEntity
         CLigne = ""
 
         Dim typex As Short = 0
-        Dim NumCalque As String = ""
+        Dim Couleur As String = ""
         Dim Pdebut As System.Drawing.PointF = New PointF(-1, -1)
         For Linc As Integer = 0 To Lcount - 2
             CLigneOLD = CLigne
@@ -456,7 +454,7 @@ Public Class convertDxfToSchemaEntity
             ' not taken as a vertex; of the header only the colour is read.
             Select Case typex
                 Case 1
-                    If CLigneOLD = " 62" Then NumCalque = CLigne
+                    If CLigneOLD = " 62" Then Couleur = CLigne
                 Case 2
                     Select Case CLigneOLD.ToUpper ' verifier line
                         Case " 8"
@@ -477,7 +475,7 @@ Public Class convertDxfToSchemaEntity
 
                         Case " 31"
                         Case " 62"
-                            NumCalque = CLigne
+                            Couleur = CLigne
 
                     End Select
             End Select
@@ -496,7 +494,7 @@ Public Class convertDxfToSchemaEntity
                         ' the segment at the first VERTEX.
                         If Pdebut.X <> -1 And Pdebut.Y <> -1 Then
                             ShapeLigne = New CBlocDXF(1)
-                            ShapeLigne.CouleurDXF = NumCalque
+                            ShapeLigne.CouleurDXF = Couleur
                             ShapeLigne.ligneDXF = "VERTEX : ligneDXF N°" & Linc
                             ShapeLigne.X = stockvar(3)
                             ShapeLigne.Y = stockvar(4)
@@ -519,12 +517,12 @@ Public Class convertDxfToSchemaEntity
             If CLigne.ToUpper = "SEQEND" Then
                 If typex = 2 Then
                     typex = 0
-                    NumCalque = CLigne
+                    Couleur = CLigne
                 End If
             End If
             If CLigne.ToUpper = "POLYLINE" Then
                 typex = 1
-                NumCalque = "0"
+                Couleur = "0"
                 stockvar(3) = -1 : stockvar(4) = -1
                 nbpoint = ""
             End If
@@ -708,7 +706,7 @@ Public Class convertDxfToSchemaEntity
         stockvar(5) = -1 : stockvar(6) = -1
         Dim un As Integer
         Dim type As Short
-        Dim NumCalque As String = "calque"
+        Dim Couleur As String = "calque"
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -772,13 +770,13 @@ Public Class convertDxfToSchemaEntity
                             If ShapeLigne.TEXTE <> "" Then
                                 If controleCalque(Bufferstring) Then
                                     If type = 2 Then
-                                        ShapeLigne.CouleurDXF = NumCalque
+                                        ShapeLigne.CouleurDXF = Couleur
                                         ShapeLigne.ligneDXF = "MTEXT : ligneDXF N°" & Linc & " CouleurDXF:" & ShapeLigne.CouleurDXF
                                         ShapeLigne.Block = BlockID
-                                        If NumCalque = "calque" Then
+                                        If Couleur = "calque" Then
                                             ShapeLigne.CouleurDXF = stockcouleurcalque(findNumCalqueByName(Bufferstring))
                                         Else
-                                            ShapeLigne.CouleurDXF = NumCalque
+                                            ShapeLigne.CouleurDXF = Couleur
                                         End If
                                         objetsDXF.Add(ShapeLigne)
                                         type = 0
@@ -787,7 +785,7 @@ Public Class convertDxfToSchemaEntity
                             End If
                         Case " 31"
                         Case " 62"
-                            NumCalque = CLigne.Trim
+                            Couleur = CLigne.Trim
                         Case " 48"
                             ShapeLigne.SCALE = trouveval(CLigne)
                     End Select
@@ -797,7 +795,7 @@ Public Class convertDxfToSchemaEntity
 
             If CLigne.ToUpper = "MTEXT" Or CLigne.ToUpper = "TEXT" Then
                 type = 1
-                NumCalque = "calque"
+                Couleur = "calque"
             End If
         Next
     End Sub

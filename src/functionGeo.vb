@@ -24,7 +24,7 @@ Module functionGeo
     ''' Direction of the vector (longX, longY) in radians, in [0, 2π); e.g. (-1, 1) gives Atan(-1) +
     ''' π = 3π/4. The zero vector returns 0. The result is a boxed Double.
     ''' </summary>
-    Function agl2L(ByRef longX As Single, ByRef longY As Single) As Object
+    Function angleVecteur(ByRef longX As Single, ByRef longY As Single) As Object
         If (longX < 0 And longY > 0) Then
 
             Return 90 * radians + System.Math.Atan(longY / longX) + 90 * radians
@@ -116,7 +116,7 @@ Module functionGeo
     ''' Direction in radians from (x2,y2) to (x1,y1), in (0, 2π]. With g = 1 and both points equal
     ''' to 2 decimals, it returns the sentinel -9 instead.
     ''' </summary>
-    Function distanceRayon(ByRef x1 As Single, ByRef y1 As Single, ByRef x2 As Single, ByRef y2 As Single, ByRef g As Short) As Single
+    Function angleDirection(ByRef x1 As Single, ByRef y1 As Single, ByRef x2 As Single, ByRef y2 As Single, ByRef g As Short) As Single
 
         If (System.Math.Round(x1, 2) = System.Math.Round(x2, 2) And System.Math.Round(y1, 2) = System.Math.Round(y2, 2)) And g = 1 Then
 
@@ -128,7 +128,7 @@ Module functionGeo
         dx = x1 - x2
         dy = y1 - y2
 
-        x = CSng(agl2L(dx, dy))
+        x = CSng(angleVecteur(dx, dy))
         ' An angle of 0 is reported as a full turn, so the result is never 0.
         If x = 0 Then x = 360 * radians
 
@@ -378,10 +378,10 @@ Module functionGeo
 
         If s = "ACD24" Then
 
-            Dim A1 As Single = distanceRayon(xe, ye, xcenter, ycenter, 0) * degrées
+            Dim A1 As Single = angleDirection(xe, ye, xcenter, ycenter, 0) * degrées
 
             ' A1 lies in (0, 360] and A2 in (-360, 0], so A1 - A2 lies in (0, 720).
-            Dim A2 As Single = distanceRayon(xs, ys, xcenter, ycenter, 0) * degrées - 360
+            Dim A2 As Single = angleDirection(xs, ys, xcenter, ycenter, 0) * degrées - 360
 
             Dim y As CBlocDXF
             y = New CBlocDXF(3)
@@ -398,9 +398,9 @@ Module functionGeo
 
         ElseIf s = "AD14" Then
 
-            Dim A1 As Single = distanceRayon(xe, ye, xcenter, ycenter, 0) * degrées
+            Dim A1 As Single = angleDirection(xe, ye, xcenter, ycenter, 0) * degrées
 
-            Dim A2 As Single = distanceRayon(xs, ys, xcenter, ycenter, 0) * degrées - 360
+            Dim A2 As Single = angleDirection(xs, ys, xcenter, ycenter, 0) * degrées - 360
 
             Dim y As CBlocDXF
             y = New CBlocDXF(3)
@@ -417,9 +417,9 @@ Module functionGeo
 
         ElseIf s = "B14" Then
 
-            Dim A1 As Single = distanceRayon(xe, ye, xcenter, ycenter, 0) * degrées
+            Dim A1 As Single = angleDirection(xe, ye, xcenter, ycenter, 0) * degrées
 
-            Dim A2 As Single = distanceRayon(xs, ys, xcenter, ycenter, 0) * degrées - 360
+            Dim A2 As Single = angleDirection(xs, ys, xcenter, ycenter, 0) * degrées - 360
 
             Dim y As CBlocDXF
             y = New CBlocDXF(3)
@@ -444,9 +444,9 @@ Module functionGeo
 
         ElseIf s = "AD13" Or s = "B23" Or s <> "" Then
 
-            Dim A1 As Single = distanceRayon(xe, ye, xcenter, ycenter, 0) * degrées
+            Dim A1 As Single = angleDirection(xe, ye, xcenter, ycenter, 0) * degrées
 
-            Dim A2 As Single = distanceRayon(xs, ys, xcenter, ycenter, 0) * degrées - 360
+            Dim A2 As Single = angleDirection(xs, ys, xcenter, ycenter, 0) * degrées - 360
 
             Dim y As CBlocDXF
             y = New CBlocDXF(3)
@@ -491,8 +491,8 @@ Module functionGeo
             crc.X = center.X
             crc.Y = center.Y
             crc.RAYON = rayon
-            crc.AngelDep = distanceRayon(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
-            crc.AngelEcart = distanceRayon(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
+            crc.AngelDep = angleDirection(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
+            crc.AngelEcart = angleDirection(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
             Return crc
         Else
 
@@ -502,8 +502,8 @@ Module functionGeo
             crc.X = center.X
             crc.Y = center.Y
             crc.RAYON = rayon
-            crc.AngelDep = distanceRayon(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
-            crc.AngelEcart = distanceRayon(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
+            crc.AngelDep = angleDirection(Pe.X, Pe.Y, center.X, center.Y, 0) * degrées
+            crc.AngelEcart = angleDirection(Pa.X, Pa.Y, center.X, center.Y, 0) * degrées
             Return crc
         End If
 

@@ -336,9 +336,9 @@ Public Class RuleTests
     <Fact>
     Sub FunctionGeo_DistanceAngleAndBulge()
         Assert.Equal(5.0F, distancepyta(0, 0, 3, 4))
-        Assert.Equal(3 * Math.PI / 4, CDbl(agl2L(-1, 1)), 5)
-        Assert.Equal(3 * Math.PI / 2, CDbl(agl2L(0, -1)), 5)
-        Assert.Equal(0.0, CDbl(agl2L(0, 0)))
+        Assert.Equal(3 * Math.PI / 4, CDbl(angleVecteur(-1, 1)), 5)
+        Assert.Equal(3 * Math.PI / 2, CDbl(angleVecteur(0, -1)), 5)
+        Assert.Equal(0.0, CDbl(angleVecteur(0, 0)))
         Dim arc As CBlocDXF = LWBulgeCalc(New PointF(0, 0), New PointF(2, 0), 1)
         Assert.Equal(New Single() {1, 0, 1}, New Single() {arc.X, arc.Y, arc.RAYON})
         arc = LWBulgeCalc(New PointF(0, 0), New PointF(2, 0), -1)
