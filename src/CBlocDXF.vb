@@ -610,19 +610,15 @@ Public Class CBlocDXF
     Public ReadOnly Property Angle1() As Single
 
         Get
-            Dim ang As Single
             ' Angle2 swaps the argument order; neither multiplies by degrées as the arc code does.
-            ang = angleDirection(X, Y, X1, Y1, 0)
-            Return ang
+            Return angleDirection(X, Y, X1, Y1, 0)
         End Get
     End Property
 
     Public ReadOnly Property Angle2() As Single
 
         Get
-            Dim ang As Single
-            ang = angleDirection(X1, Y1, X, Y, 0)
-            Return ang
+            Return angleDirection(X1, Y1, X, Y, 0)
         End Get
     End Property
 

@@ -58,10 +58,7 @@ Public Class CBlocDXFs
     End Function
 
     Public Sub Add(ByRef Vobj As CBlocDXF)
-        Dim dejaPresent As Boolean = False
-        If dejaPresent = False Then
-            _Entitys.Add(Vobj)
-        End If
+        _Entitys.Add(Vobj)
     End Sub
 
     Public Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo

@@ -21,8 +21,7 @@ Public Class CBlocs
     Public Default ReadOnly Property item(ByVal Key As Integer) As Cbloc
         Get
             Try
-                Dim T As Cbloc = _Entitys.Item(Key)
-                Return T
+                Return _Entitys.Item(Key)
             Catch ex As Exception
             End Try
             Return Nothing
@@ -138,8 +137,6 @@ Public Class CBlocs
         Dim blocsPositifs As New CBlocs
         Dim l As New ArrayList
         Dim blocsNegatifs As CBlocs
-        Dim C As Cbloc = Nothing
-        i = 0
         'dessiner les fonds en premier
         For i = 0 To _Entitys.Count - 1
             Dim bloc As Cbloc = _Entitys.Item(i)
@@ -161,20 +158,17 @@ Public Class CBlocs
         ' Descending order: the block with the largest Y is drawn first, and the smallest Y ends
         ' up on top.
         l.Reverse()
-        i = 0
         For Each tri As Object In l
             For i = 0 To _Entitys.Count - 1
                 Dim bloc As Cbloc = _Entitys.Item(i)
                 ' Each key is mapped back to its block by scanning the whole list, so this costs
                 ' blocks squared.
                 If tri = (FormatY(bloc.Y) & ";" & bloc.ID) Then
-                    C = bloc
-                    blocsPositifs.Add(C)
+                    blocsPositifs.Add(bloc)
                 End If
             Next
         Next
 
-        i = 0
         For i = 0 To blocsPositifs.Count - 1
             Dim bloc As Cbloc = blocsPositifs.item(i)
             If bloc.TypeGeo = 1 Then
@@ -186,7 +180,6 @@ Public Class CBlocs
         ' depuis le debut
 
         blocsNegatifs = New CBlocs
-        blocsNegatifs = New CBlocs
         l = New ArrayList
         For i = 0 To _Entitys.Count - 1
             Dim bloc As Cbloc = _Entitys.Item(i)
@@ -196,17 +189,14 @@ Public Class CBlocs
         Next
         ' Negative Y blocks are not reversed and are drawn in ascending key order.
         l.Sort()
-        i = 0
         For Each tri As Object In l
             For i = 0 To _Entitys.Count - 1
                 Dim bloc As Cbloc = _Entitys.Item(i)
                 If tri = (FormatY(bloc.Y) & ";" & bloc.ID) Then
-                    C = bloc
-                    blocsNegatifs.Add(C)
+                    blocsNegatifs.Add(bloc)
                 End If
             Next
         Next
-        i = 0
         For i = 0 To blocsNegatifs.Count - 1
             Dim bloc As Cbloc = blocsNegatifs.item(i)
             If bloc.TypeGeo = 1 Then
@@ -214,7 +204,6 @@ Public Class CBlocs
             End If
         Next
 
-        i = 0
         For i = 0 To blocsNegatifs.Count - 1
             Dim bloc As Cbloc = blocsNegatifs.item(i)
             If bloc.TypeGeo = 10 Then
@@ -222,7 +211,6 @@ Public Class CBlocs
             End If
         Next
 
-        i = 0
         For i = 0 To blocsPositifs.Count - 1
             Dim bloc As Cbloc = blocsPositifs.item(i)
             If bloc.TypeGeo = 10 Then
@@ -324,7 +312,6 @@ Public Class CBlocs
     ''' </summary>
     Public Function EntityClickDown(ByVal M As PointF, ByVal zoom As Single) As Boolean
         Dim i As Integer
-        Dim retour As Boolean = False
         Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
             bloc = _Entitys.Item(i)
@@ -336,7 +323,7 @@ Public Class CBlocs
                 End If
             End If
         Next
-        Return retour
+        Return False
     End Function
 
     ''' <summary>
@@ -344,7 +331,6 @@ Public Class CBlocs
     ''' </summary>
     Public Function EntityOnMove(ByVal M As PointF, ByVal zoom As Single) As String
         Dim i As Integer
-        Dim retour As Boolean = False
         Dim bloc As Cbloc
         For i = 0 To _Entitys.Count - 1
             bloc = _Entitys.Item(i)

@@ -79,12 +79,10 @@ Public Class CEntity
     Sub New(ByVal IdType As Integer)
         Me._TypeGeo = IdType
         Me._couleurTrait = System.Drawing.Color.White
-        Dim idstr As String
-        Dim randX As Integer = CSng(Rnd() * 1500)
-        Dim randY As Integer = CSng(Rnd() * 1500)
-        idstr = randX.ToString & "_" & System.DateTime.Now.Month & "_" & System.DateTime.Now.Year & "_" & _
+        Dim randX As Integer = Rnd() * 1500
+        Dim randY As Integer = Rnd() * 1500
+        _IDSTR = randX.ToString & "_" & System.DateTime.Now.Month & "_" & System.DateTime.Now.Year & "_" & _
             System.DateTime.Now.Day & "_" & System.DateTime.Now.Hour & "_" & System.DateTime.Now.Minute & "_" & System.DateTime.Now.Second & "_" & randY
-        _IDSTR = idstr
 
     End Sub
     Public Property TypeGeo() As Integer

@@ -87,21 +87,14 @@ Public Class CRender
 
     Public Sub Paint(ByVal g As Graphics, ByVal Origine As PointF, ByVal zoom As Single)
         On Error Resume Next
-        Dim texte As String
-        Dim sf As New StringFormat
-        sf.Alignment = StringAlignment.Center
-        sf.LineAlignment = StringAlignment.Center
-        Dim pen As New Pen(Color.Black)
         ' Y points upward, so the top edge is Origine.Y minus Y times zoom. For example, origin
         ' (100,300), X=10, Y=20 and zoom 2 give a top-left corner of (120,260). The Single values
         ' are rounded to Integer pixels.
         Dim My_Rectangle As New Rectangle(Origine.X + X * zoom, Origine.Y - Y * zoom, Width * zoom, Height * zoom)
-        texte = _data
         ' Only the image is drawn. A block without dataFile paints nothing, and On Error Resume
         ' Next skips any drawing failure.
         If _datafile IsNot Nothing Then
             g.DrawImage(_datafile, My_Rectangle)
-        Else
         End If
 
     End Sub

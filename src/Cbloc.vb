@@ -13,8 +13,7 @@ Public Class Cbloc
         _TypeGeo = IdType 'Type du bloc=Type + Texte+ Image selon le logiciel
         ' Two blocks created in the same second differ only by the two random parts, each 0 to
         ' 1500.
-        Dim ID As String = CInt(Rnd() * 1500) & "_" & Date.Now.Month & "_" & Date.Now.Year & "_" & Date.Now.Day & "_" & Date.Now.Hour & "_" & Date.Now.Minute & "_" & Date.Now.Second & "_" & CInt(Rnd() * 1500)
-        _ID = ID
+        _ID = CInt(Rnd() * 1500) & "_" & Date.Now.Month & "_" & Date.Now.Year & "_" & Date.Now.Day & "_" & Date.Now.Hour & "_" & Date.Now.Minute & "_" & Date.Now.Second & "_" & CInt(Rnd() * 1500)
     End Sub
     Public Property TypeGeo() As Integer
         Get
@@ -197,7 +196,7 @@ Public Class Cbloc
     Public Sub PaintPoint(g As Graphics, Origine As PointF, zoom As Single)
         ' This draws an 8-pixel marker centred on (X,Y), with Y flipped like in Paint.
         Dim myRect As Rectangle = New System.Drawing.Rectangle(CInt(Origine.X + (X * zoom) - 4), CInt(Origine.Y - (Y * zoom + 4)), 8, 8)
-        Dim rect As RectangleF = CType(myRect, RectangleF)  '  Declare an arbitrary rect 
+        Dim rect As RectangleF = myRect
         g.FillEllipse(Brushes.Red, rect)
         g.DrawEllipse(Pens.Black, rect) '  draw the arbitrary rect 
     End Sub

@@ -329,7 +329,7 @@ Public Class FormImportDxf
         hauteurCanva = Math.Max(1, hauteurOrigin * coef)
         ' The X offset moves MinX to 0, and the Y offset is taken from MaxY, both in canvas
         ' pixels.
-        Dim f As New PointF(CSng(schemaObjets.MinX(1)) * coef * -1, CSng(schemaObjets.MaxY(1)) * coef)
+        Dim f As New PointF(schemaObjets.MinX(1) * coef * -1, schemaObjets.MaxY(1) * coef)
 
         Dim rendu As Bitmap = New Bitmap(largeurCanva, hauteurCanva)
         Dim g As Graphics = Graphics.FromImage(rendu)

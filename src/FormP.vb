@@ -143,7 +143,6 @@ Public Class FormP
         h = h * coef
         RectangleZoom.X = ptsMonde.X - w / 2
         RectangleZoom.Y = ptsMonde.Y - h / 2
-        RectangleZoom.Y = RectangleZoom.Y
         RectangleZoom.Width = w
         RectangleZoom.Height = h
         fe.Refresh()
@@ -230,7 +229,6 @@ Public Class FormP
             Dim gr = e.Graphics
             Dim edit As PointF
             Dim rad As Single = RayonTotal / zoom
-            Dim rad2 As Single = 90 * radians
             Dim ra As Single
             Dim te As Integer = 30
             ra = AngleTotal * radians
@@ -363,7 +361,6 @@ Public Class FormP
         Dim grs As Graphics = Graphics.FromImage(im)
         BaseBlocs.Paint(grs, New PointF(origine.X, origine.Y), zoom)
         grs.Dispose()
-        Dim tt As Integer = (Rnd() * 15000)
         TempRender.dataFile = im
         Ecran.Refresh()
     End Sub
@@ -387,7 +384,6 @@ Public Class FormP
                 PanelTitle.Top = ToolBase.Height + 25
                 TextObj.Focus()
             End If
-            onObjXY = New PointF(XTM, YTM)
             If onPoint(onObjXY, toolPoints(1)) Then
                 ' The block is taken out of BaseBlocs and comes back when tool 3 drops it with a
                 ' left click, or where it was with a right click.
@@ -401,7 +397,6 @@ Public Class FormP
                 Ecran.Refresh()
                 Exit Sub
             End If
-            onObjXY = New PointF(XTM, YTM)
             If onPoint(onObjXY, toolPoints(2)) Then
                 BaseBlocs.Remove(menuBlocs.ID)
                 menuBlocs = Nothing
@@ -727,15 +722,12 @@ Public Class FormP
         WriteUserFolder.FormGen.ProgressBarPlan.Refresh()
         WriteUserFolder.FormGen.deleteListeFond()
         Dim im As Image = Image.FromFile((WriteUserFolder.UserFolder & "\Files\" & img).Replace("\", "/"))
-        Dim t As Integer = im.Width / 4
         Dim hauteur As Integer = im.Height / 5
-        Dim posX As Integer = 0
-        Dim posY As Integer = 0
         Dim startname As String = ""
 
         Dim idx As Integer = Rnd() * 1500
         Dim idx2 As Integer = Rnd() * 1500
-        startname = idx.ToString & "_" & CStr(Now.Month) & "_" & CStr(Now.Year) & "_" & CStr(Now.Day) & "_" & CStr(Now.Hour) & "_" & CStr(Now.Minute) & "_" & CStr(Now.Second) & "_" & idx2
+        startname = idx.ToString & "_" & Now.Month & "_" & Now.Year & "_" & Now.Day & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & "_" & idx2
         WriteUserFolder.FormGen.ProgressBarPlan.Value = 2
         WriteUserFolder.FormGen.ProgressBarPlan.Refresh()
         WriteUserFolder.FormGen.CreateImages(im, 0, startname)
@@ -871,7 +863,6 @@ Public Class FormP
                 Dim shortName As String = Mid(file, Len(FileFromFolder) + 1)
                 shortName = (Replace(shortName, "\", ""))
                 If System.IO.File.Exists(file) And shortName.IndexOf(".exe") = -1 Then
-                    Dim shortname2 As String = shortName
                     CopieFileExecuteHTML(file, FolderDest & "\" & shortName)
                 ElseIf Directory.Exists(file) Then
                     If Not Directory.Exists(FolderDest & "\" & shortName) Then Directory.CreateDirectory(FolderDest & "\" & shortName)

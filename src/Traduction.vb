@@ -182,18 +182,18 @@ Module Traduction
         txt = LireTexte(Application.StartupPath + "\traductor\" + lg + ".txt")
         ' Expects one "source;translation" pair per line. CR is stripped from the value, and text
         ' after a second ";" is ignored. Lines without ";" are skipped.
-        Dim arr() As String = txt.Split(CStr(vbLf))
+        Dim arr() As String = txt.Split(vbLf)
 
         Dim i As Integer
         For i = 0 To arr.Length - 1
 
             If arr(i).IndexOf(";") <> -1 Then
                 Dim rowValue() As String = arr(i).Split(";")
-                If Not rowValue(0) = "" And Not rowValue(0) = "" Then
+                If Not rowValue(0) = "" Then
 
                     Dim ValThen As String = rowValue(1)
-                    ValThen = ValThen.Replace(CStr(vbLf), "")
-                    ValThen = ValThen.Replace(CStr(vbCr), "")
+                    ValThen = ValThen.Replace(vbLf, "")
+                    ValThen = ValThen.Replace(vbCr, "")
                     ' The first entry for a key wins; later duplicates are ignored.
                     If ParamTraduction.ContainsKey(rowValue(0).Trim.ToLower) Then
                     Else

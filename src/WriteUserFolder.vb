@@ -19,22 +19,16 @@ Module WriteUserFolder
 
         CreatePathUser()
 
-        Dim TrouveDataFolder As Boolean = False
         Try
             Dim chaineDataFolder As String
             chaineDataFolder = System.Environment.GetEnvironmentVariable("USERPROFILE")
             chaineDataFolder = chaineDataFolder + "\VeltaVo\SELDEVIK"
             If System.IO.Directory.Exists(chaineDataFolder) = True Then
                 UserFolder = chaineDataFolder
-                TrouveDataFolder = True
             End If
         Catch ex As Exception
             UserFolder = ""
         End Try
-
-        If TrouveDataFolder = True Then
-
-        End If
 
 
     End Sub
@@ -181,10 +175,7 @@ Module WriteUserFolder
             sous = Mid$(chaine, Len(folder1) + 1)
             sous = Replace(sous, "\", "")
             If System.IO.File.Exists(chaine) = True And (sous.IndexOf(".xml") <> -1 Or sous.IndexOf(".html") <> -1 Or sous.IndexOf(".jpg") <> -1 Or sous.IndexOf(".css") <> -1 Or sous.IndexOf(".png") <> -1) Then
-                Dim AfficheFile As String = sous
                 CopieFileExecute(chaine, FolderDest + "\" + sous)
-            Else
-
             End If
 
         Next
@@ -242,7 +233,6 @@ Module WriteUserFolder
             sous = Mid$(chaine, Len(folder1) + 1)
             sous = Replace(sous, "\", "")
             If System.IO.File.Exists(chaine) = True And (sous.IndexOf(".xml") <> -1 Or sous.IndexOf(".jpg") <> -1 Or sous.IndexOf(".html") <> -1 Or sous.IndexOf(".css") <> -1 Or sous.IndexOf(".png") <> -1 Or sous.IndexOf(".gif") <> -1) Then
-                Dim AfficheFile As String = sous
                 CopieFileExecute(chaine, FolderDest + "\" + sous)
             ElseIf System.IO.Directory.Exists(chaine) Then
                 ' The destination subfolder must exist before recursing into it.
@@ -304,7 +294,6 @@ Module WriteUserFolder
     ''' </summary>
     Function listerFichiers() As ArrayList
         Dim ContentFolder As ArrayList = New ArrayList
-        Dim nb As Integer = 0
         ' The trailing backslash makes Mid return just the name, e.g. "...\Files\plan.xml" gives
         ' "plan.xml".
         Dim folder As String = UserFolder + "\Files\"
@@ -326,12 +315,6 @@ Module WriteUserFolder
 
         End Try
 
-        Try
-
-        Catch ex As Exception
-
-        End Try
-
         Return ContentFolder
     End Function
 
@@ -340,8 +323,6 @@ Module WriteUserFolder
     ''' the first failing delete stops the rest.
     ''' </summary>
     Sub Efface_Fichiers()
-        Dim ContentFolder As ArrayList = New ArrayList
-        Dim nb As Integer = 0
         Dim folder As String = UserFolder + "\Files\"
         Try
             Dim fichier As String

@@ -288,7 +288,6 @@ Public Class convertDxfToSchemaEntity
 
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
-        Dim un As Integer
         Dim type As Short
         ' Local colour text that hides the field. Arcs without a 62 code get "0", not the layer
         ' colour.
@@ -437,7 +436,6 @@ Public Class convertDxfToSchemaEntity
 
         Dim ShapeLigne As CBlocDXF
         ShapeLigne = New CBlocDXF(1)
-        Dim point As System.Drawing.PointF
         nbpoint = ""
         Bufferstring = ""
         CLigne = ""
@@ -804,7 +802,7 @@ Public Class convertDxfToSchemaEntity
     ''' three-point shape and the fourth a four-point one. Segment starts with 301 points and grows.
     ''' </summary>
     Public Sub trouveHATCH()
-        Dim un, deux, compteur3 As Integer
+        Dim un, deux As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -917,11 +915,10 @@ Public Class convertDxfToSchemaEntity
     Public Sub trouveHACHURES()
 
         BaseHatchs = New CHatchs
-        Dim un, deux, compteur3 As Integer
+        Dim un, deux As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
-        Dim ShapeHatch As CBlocDXF
         Dim Segment(300) As System.Drawing.PointF
         Dim Couleur As String = "calque"
         Dim ShapeHatchs As CHatch
@@ -1172,7 +1169,6 @@ Public Class convertDxfToSchemaEntity
     ''' queued.
     ''' </summary>
     Public Sub trouveInsert()
-        Dim un As Integer
         Dim type As Short
         objetsByBlockDXF = New CBlocDXFs
         Dim Bufferstring As String
@@ -1309,7 +1305,6 @@ Public Class convertDxfToSchemaEntity
     ''' py), with NAMEGROUPE set to the block name. An empty IdBlock copies nothing.
     ''' </summary>
     Private Function insertAllElementsOfBlocks(ByVal IdBlock As String, ByVal px As Single, ByVal py As Single, ByVal txtcomment As String) As Boolean
-        Dim retour As Boolean
         For I As Integer = 0 To objetsDXF.Count - 1
             Dim blocDXF As CBlocDXF = objetsDXF.Item(I)
             If IdBlock <> "" Then
