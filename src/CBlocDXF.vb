@@ -56,13 +56,13 @@ Public Class CBlocDXF
     Public Property ID() As String
         Get
 
-            If _TypeGeo <> 5 And _TypeGeo <> 3 Then
+            If _TypeGeo <> 5 And _TypeGeo <> IDTypeEntityFormeDXF.ArcDxf Then
                 ' Math.Round rounds halves to even, so 2.5 gives 2 and 3.5 gives 4; elements
                 ' closer than about half a unit can share a key.
                 Return Math.Round(_X) & "_" & Math.Round(_Y) & "_" & Math.Round(_X1) & "_" & Math.Round(_Y1) & "_" & Math.Round(_RAYON) & "_" & Math.Round(_TypeGeo) 'permet de l'identifier dans le programme
 
             Else
-                If _TypeGeo = 3 Then
+                If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Then
                     Return Math.Round(_X) & "_" & Math.Round(_Y) & "_" & Math.Round(_RAYON) & "_" & Math.Round(_AngelDep) & "_" & Math.Round(_AngelEcart) & "_3"
                 Else
                     If _TypeGeo = 5 Then
@@ -706,16 +706,16 @@ Public Class CBlocDXF
         End If
         ' Any drawing error is dropped and this element is simply not drawn.
         Try
-            If _TypeGeo = 1 Then
+            If _TypeGeo = IDTypeEntityFormeDXF.LineDxf Then
                 ' Model Y points up and screen Y down, so Y is subtracted from Origine.Y.
                 g.DrawLine(crayon, Origine.X + (X1 * zoom), Origine.Y - (Y1 * zoom), Origine.X + (X * zoom), Origine.Y - (Y * zoom))
             End If
-            If _TypeGeo = 2 Then
+            If _TypeGeo = IDTypeEntityFormeDXF.Circledxf Then
                 ' The box corner is (X - RAYON, Y + RAYON) before flipping: centre (10,5), RAYON
                 ' 2, zoom 1, Origine (0,100) gives (8,93), 4 by 4.
                 g.DrawArc(crayon, Origine.X + ((X - RAYON) * zoom), Origine.Y - (Y + RAYON) * zoom, RAYON * 2 * zoom, RAYON * 2 * zoom, 0, 360)
             End If
-            If _TypeGeo = 3 Then
+            If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Then
                 g.DrawArc(crayon, Origine.X + ((X - RAYON) * zoom), Origine.Y - (Y + RAYON) * zoom, RAYON * 2 * zoom, RAYON * 2 * zoom, AngelDep, AngelEcart)
             End If
 
@@ -730,7 +730,7 @@ Public Class CBlocDXF
         ' Start values of plus or minus 10000; an unknown type returns them with the margin
         ' applied.
         Dim val As Single = 10000
-        If _TypeGeo = 1 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.LineDxf Then
             If X < val Then
                 val = X
             End If
@@ -740,7 +740,7 @@ Public Class CBlocDXF
         End If
         ' Arcs use the full circle box, so their bounds can be wider than the drawn part. Circle X
         ' 20, RAYON 3, default margin: MinX 12, MaxX 28.
-        If _TypeGeo = 3 Or _TypeGeo = 2 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Or _TypeGeo = IDTypeEntityFormeDXF.Circledxf Then
             If X < val Then
                 val = X
             End If
@@ -753,7 +753,7 @@ Public Class CBlocDXF
 
     Public Function MaxX(Optional ByVal dec As Integer = 5) As Single
         Dim val As Single = -10000
-        If _TypeGeo = 1 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.LineDxf Then
             If X > val Then
                 val = X
             End If
@@ -761,7 +761,7 @@ Public Class CBlocDXF
                 val = X1
             End If
         End If
-        If _TypeGeo = 3 Or _TypeGeo = 2 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Or _TypeGeo = IDTypeEntityFormeDXF.Circledxf Then
             If X > val Then
                 val = X
             End If
@@ -774,7 +774,7 @@ Public Class CBlocDXF
 
     Public Function MinY(Optional ByVal dec As Integer = 5) As Single
         Dim val As Single = 10000
-        If _TypeGeo = 1 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.LineDxf Then
             If Y < val Then
                 val = Y
             End If
@@ -782,7 +782,7 @@ Public Class CBlocDXF
                 val = Y1
             End If
         End If
-        If _TypeGeo = 3 Or _TypeGeo = 2 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Or _TypeGeo = IDTypeEntityFormeDXF.Circledxf Then
             If Y < val Then
                 val = Y
             End If
@@ -796,7 +796,7 @@ Public Class CBlocDXF
 
     Public Function MaxY(Optional ByVal dec As Integer = 5) As Single
         Dim val As Single = -10000
-        If _TypeGeo = 1 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.LineDxf Then
             If Y > val Then
                 val = Y
             End If
@@ -804,7 +804,7 @@ Public Class CBlocDXF
                 val = Y1
             End If
         End If
-        If _TypeGeo = 3 Or _TypeGeo = 2 Then
+        If _TypeGeo = IDTypeEntityFormeDXF.ArcDxf Or _TypeGeo = IDTypeEntityFormeDXF.Circledxf Then
             If Y > val Then
                 val = Y
             End If

@@ -197,7 +197,7 @@ Public Class convertDxfToSchemaEntity
         Dim ShapeDxf1 As CBlocDXF
         ' "calque" means the layer's line type is used.
         Dim typetypex As String = "calque"
-        ShapeDxf1 = New CBlocDXF(1)
+        ShapeDxf1 = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
         Bufferstring = ""
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
@@ -219,7 +219,7 @@ Public Class convertDxfToSchemaEntity
                         Case " 10"
                             ' A fresh object at each start X keeps the values of a skipped line
                             ' out of the next one.
-                            ShapeDxf1 = New CBlocDXF(1)
+                            ShapeDxf1 = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                             ShapeDxf1.X = CLigne
                             un += 1
                         Case " 20"
@@ -296,7 +296,7 @@ Public Class convertDxfToSchemaEntity
         Dim CLigneOLD As String
         Dim CLigne As String
         Dim ShapeArc As CBlocDXF
-        ShapeArc = New CBlocDXF(3)
+        ShapeArc = New CBlocDXF(IDTypeEntityFormeDXF.ArcDxf)
         Bufferstring = ""
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
@@ -337,7 +337,7 @@ Public Class convertDxfToSchemaEntity
                                     ' A new object is made only after an arc is added. An arc
                                     ' rejected by the layer test leaves its values to be
                                     ' overwritten by the next one.
-                                    ShapeArc = New CBlocDXF(3)
+                                    ShapeArc = New CBlocDXF(IDTypeEntityFormeDXF.ArcDxf)
                                 End If
 
                                 type = 0
@@ -371,7 +371,7 @@ Public Class convertDxfToSchemaEntity
         Dim CLigneOLD As String
         Dim CLigne As String
         Dim ShapeCercle As CBlocDXF
-        ShapeCercle = New CBlocDXF(2)
+        ShapeCercle = New CBlocDXF(IDTypeEntityFormeDXF.Circledxf)
         Bufferstring = ""
         CLigne = ""
         For Linc As Integer = 0 To Lcount - 2
@@ -390,7 +390,7 @@ Public Class convertDxfToSchemaEntity
                         Case " 8"
                             Bufferstring = CLigne.ToUpper
                         Case " 10"
-                            ShapeCercle = New CBlocDXF(2)
+                            ShapeCercle = New CBlocDXF(IDTypeEntityFormeDXF.Circledxf)
                             ShapeCercle.X = CLigne
                         Case " 20"
                             ShapeCercle.Y = CLigne
@@ -435,7 +435,7 @@ Public Class convertDxfToSchemaEntity
         Dim CLigne As String
 
         Dim ShapeLigne As CBlocDXF
-        ShapeLigne = New CBlocDXF(1)
+        ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
         nbpoint = ""
         Bufferstring = ""
         CLigne = ""
@@ -491,7 +491,7 @@ Public Class convertDxfToSchemaEntity
                         ' Pdebut stays at -1, -1 until a vertex has been read, which suppresses
                         ' the segment at the first VERTEX.
                         If Pdebut.X <> -1 And Pdebut.Y <> -1 Then
-                            ShapeLigne = New CBlocDXF(1)
+                            ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                             ShapeLigne.CouleurDXF = Couleur
                             ShapeLigne.ligneDXF = "VERTEX : ligneDXF N°" & Linc
                             ShapeLigne.X = stockvar(3)
@@ -544,7 +544,7 @@ Public Class convertDxfToSchemaEntity
         Dim CLigne As String
 
         Dim ShapeLigne As CBlocDXF
-        ShapeLigne = New CBlocDXF(1)
+        ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
         Dim point As System.Drawing.PointF
         nbpoint = ""
         Bufferstring = ""
@@ -579,7 +579,7 @@ Public Class convertDxfToSchemaEntity
                                 stockvar(5) = point.X
                                 stockvar(6) = point.Y
                                 If controleCalque(Bufferstring) Then
-                                    ShapeLigne = New CBlocDXF(1)
+                                    ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                                     ShapeLigne.X = stockvar(3)
                                     ShapeLigne.Y = stockvar(4)
                                     ShapeLigne.X1 = stockvar(5)
@@ -659,7 +659,7 @@ Public Class convertDxfToSchemaEntity
             If controlEnd(CLigne) And typex <> 0 Then
                 If controleCalque(Bufferstring) Then
                     If typex = 1 And BulgeVal = 0 And EcartVal Then
-                        ShapeLigne = New CBlocDXF(1)
+                        ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                         If Couleur = "calque" Then
                             ShapeLigne.CouleurDXF = stockcouleurcalque(findNumCalqueByName(Bufferstring))
                         Else
@@ -1087,7 +1087,7 @@ Public Class convertDxfToSchemaEntity
         Dim CLigneOLD As String
         Dim CLigne As String
         Dim ShapeLigne As CBlocDXF
-        ShapeLigne = New CBlocDXF(1)
+        ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
         Dim point As System.Drawing.PointF
         Dim Couleur As String
         nbpoint = ""
@@ -1114,7 +1114,7 @@ Public Class convertDxfToSchemaEntity
                             stockvar(5) = point.X
                             stockvar(6) = point.Y
                             If controleCalque(NumCalque) Then
-                                ShapeLigne = New CBlocDXF(1)
+                                ShapeLigne = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                                 ShapeLigne.ligneDXF = "SPLINE : ligneDXF N°" & un
                                 ShapeLigne.Block = BlockID
                                 ShapeLigne.CouleurDXF = Couleur
