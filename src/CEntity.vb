@@ -1438,9 +1438,8 @@ Public Class CEntity
     ''' and X 350 give XH 50; MaxY 300 and Y 100 give YH 200.
     ''' </summary>
     Sub calculPos(ByVal Origine As System.Drawing.PointF, ByVal zoom As Single, ByVal largX As Single, ByVal largY As Single, ByVal MaxY As Single, ByVal MaxX As Single)
-        Dim C, D As Single
+        Dim C As Single
         C = MaxX - largX
-        D = MaxY - largY
         Dim P As New PointF(X - C, MaxY - Y)
         XH = P.X
         YH = P.Y

@@ -44,19 +44,11 @@ Module ExportAllHtml
     ''' entries in place.
     ''' </summary>
     Sub Vide_Folder(ByVal FolderDest As String)
-        Dim base As String = ""
-        Dim i As Integer
         Dim pasfile(), ent As String
-
-        Dim listefile As New ArrayList
-        i = 0
 
         Try
             pasfile = System.IO.Directory.GetFileSystemEntries(FolderDest)
             For Each ent In pasfile
-                Dim enfant As String
-                enfant = Mid(ent, Len(base) + 1)
-                enfant = Replace(enfant, "\", "")
                 If System.IO.File.Exists(ent) Then
                     System.IO.File.Delete(ent)
                 Else
@@ -73,19 +65,11 @@ Module ExportAllHtml
     ''' not visit subfolders. Errors are ignored.
     ''' </summary>
     Sub Vide_Folder_Fond(ByVal FolderDest As String)
-        Dim base As String = ""
-        Dim i As Integer
         Dim pasfile(), ent As String
-
-        Dim listefile As New ArrayList
-        i = 0
 
         Try
             pasfile = System.IO.Directory.GetFileSystemEntries(FolderDest)
             For Each ent In pasfile
-                Dim enfant As String
-                enfant = Mid(ent, Len(base) + 1)
-                enfant = Replace(enfant, "\", "")
                 If System.IO.File.Exists(ent) And ent.IndexOf("_fondback_") <> -1 Then
                     System.IO.File.Delete(ent)
 
@@ -114,8 +98,6 @@ Module ExportAllHtml
                 enfant = Mid(ent, Len(base) + 1)
                 enfant = Replace(enfant, "\", "")
                 If System.IO.File.Exists(ent) = True And (enfant.IndexOf(".js") <> -1 Or enfant.IndexOf(".html") <> -1 Or enfant.IndexOf(".jpg") <> -1 Or enfant.IndexOf(".png") <> -1 Or enfant.IndexOf(".gif") <> -1 Or enfant.IndexOf(".css") <> -1 Or enfant.IndexOf(".php") <> -1) Or enfant.IndexOf(".svg") <> -1 Or enfant.IndexOf(".htc") <> -1 Or enfant.IndexOf(".xml") <> -1 Then
-                    Dim NomFileDest As String = enfant
-
                     CopieFileExecuteHTML(ent, FolderDest + "\" + enfant)
 
                 End If
@@ -140,8 +122,6 @@ Module ExportAllHtml
                 enfant = Mid(ent, Len(base) + 1)
                 enfant = Replace(enfant, "\", "")
                 If System.IO.File.Exists(ent) = True And (enfant.IndexOf(".js") <> -1 Or enfant.IndexOf(".html") <> -1 Or enfant.IndexOf(".jpg") <> -1 Or enfant.IndexOf(".png") <> -1 Or enfant.IndexOf(".gif") <> -1 Or enfant.IndexOf(".css") <> -1 Or enfant.IndexOf(".php") <> -1) Or enfant.IndexOf(".svg") <> -1 Or enfant.IndexOf(".xml") <> -1 Then
-                    Dim NomFileDest As String = enfant
-
                     CopieFileExecuteHTML(ent, FolderDest + "\" + enfant)
 
                 End If
@@ -188,8 +168,6 @@ Module ExportAllHtml
                 enfant = Mid(ent, Len(base) + 1)
                 enfant = Replace(enfant, "\", "")
                 If System.IO.File.Exists(ent) = True And enfant.IndexOf(".exe") = -1 Then
-                    Dim NomFileDest As String = enfant
-
                     CopieFileExecuteHTML(ent, FolderDest + "\" + enfant)
 
                 ElseIf System.IO.Directory.Exists(ent) Then

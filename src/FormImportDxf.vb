@@ -74,7 +74,6 @@ Public Class FormImportDxf
     End Sub
 
     Private Sub ImportCalque(ByVal i As Integer)
-        Dim p As Integer = 0
         Dim compex As Integer = 0
         Dim compe As Integer = 0
 
@@ -90,7 +89,6 @@ Public Class FormImportDxf
             s.changeNumCalque(i)
             s.chargeElements()
             ProgressBar1.Value = 0 : ProgressBar1.Refresh()
-            Dim compt2 As Integer = 0
             For j As Integer = 0 To s.objetsDXF.Count - 1
                 ligneCalque = s.objetsDXF.Item(j)
                 ' le test suivant  ligneCalque.Block evite l'import des blocks
@@ -319,10 +317,7 @@ Public Class FormImportDxf
         Dim largeurOrigin As Integer = CInt(schemaObjets.MaxX(1) - schemaObjets.MinX(1))
         Dim hauteurOrigin As Integer = CInt(schemaObjets.MaxY(1) - schemaObjets.MinY(1))
         Dim hauteurCanva As Integer
-        Dim largeureB As Integer = largeurOrigin
-        Dim hauteureB As Integer = hauteurOrigin
         Dim coef As Single
-        Dim mondossier As String = "render"
         ' e.g. a drawing 500 wide and 300 high gives coef 4 and a 2000 x 1200 canvas.
         coef = largeurCanva / largeurOrigin
         ' At least one pixel high, for a drawing much wider than high.

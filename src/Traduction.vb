@@ -20,7 +20,6 @@ Module Traduction
 
         End If
 
-        Dim NbControls As Integer = ctl.Controls.Count
         Dim Obj As Object
         Dim ObjType As String
         For Each Obj In ctl.Controls

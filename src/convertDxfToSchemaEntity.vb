@@ -187,7 +187,6 @@ Public Class convertDxfToSchemaEntity
     Public Sub trouveLignes()
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
-        Dim un As Integer
         Dim type As Short
         ' "calque" means the layer colour is taken from stockcouleurcalque.
         Dim Couleur As String = "calque"
@@ -221,16 +220,12 @@ Public Class convertDxfToSchemaEntity
                             ' out of the next one.
                             ShapeDxf1 = New CBlocDXF(IDTypeEntityFormeDXF.LineDxf)
                             ShapeDxf1.X = CLigne
-                            un += 1
                         Case " 20"
                             ShapeDxf1.Y = CLigne
-                            un += 1
                         Case " 11"
                             ShapeDxf1.X1 = CLigne
-                            un += 1
                         Case " 21"
                             ShapeDxf1.Y1 = CLigne
-                            un += 1
                             If controleCalque(Bufferstring) Then
                                 If type = 2 Then
 
@@ -429,7 +424,6 @@ Public Class convertDxfToSchemaEntity
 
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
-        Dim nbpointbuff As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -459,17 +453,13 @@ Public Class convertDxfToSchemaEntity
                             Bufferstring = CLigne.ToUpper
                         Case " 10"
                             stockvar(3) = CLigne
-                            nbpointbuff += 1
                         Case " 20"
                             stockvar(4) = CLigne
-                            nbpointbuff += 1
                         Case " 30"
                         Case " 11"
                             stockvar(5) = CLigne
-                            nbpointbuff += 1
                         Case " 21"
                             stockvar(6) = CLigne
-                            nbpointbuff += 1
 
                         Case " 31"
                         Case " 62"
@@ -537,7 +527,6 @@ Public Class convertDxfToSchemaEntity
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
 
-        Dim nbpointbuff As Integer
         Dim nbSommet As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
@@ -571,10 +560,8 @@ Public Class convertDxfToSchemaEntity
                             epaisseur = 0
                         Case " 10"
                             stockvar(3) = CLigne
-                            nbpointbuff += 1
                         Case " 20"
                             stockvar(4) = CLigne
-                            nbpointbuff += 1
                             If nbSommet = 1 Then
                                 stockvar(5) = point.X
                                 stockvar(6) = point.Y
@@ -709,7 +696,6 @@ Public Class convertDxfToSchemaEntity
         Dim CLigneOLD As String
         Dim CLigne As String
         Dim ShapeLigne As CBlocDXF
-        Dim IndentEspace As Single = 0
         Dim WMTEXT As Single = 0
         Dim hMTEXT As Single = 0
         ShapeLigne = New CBlocDXF(5)
@@ -739,7 +725,6 @@ Public Class convertDxfToSchemaEntity
                         Case " 41"
                             WMTEXT = trouveval(CLigne)
                         Case " 43"
-                            IndentEspace = trouveval(CLigne)
                         Case " 44"
                         Case " 50"
                         Case " 71"
@@ -802,7 +787,7 @@ Public Class convertDxfToSchemaEntity
     ''' three-point shape and the fourth a four-point one. Segment starts with 301 points and grows.
     ''' </summary>
     Public Sub trouveHATCH()
-        Dim un, deux As Integer
+        Dim un As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -812,8 +797,6 @@ Public Class convertDxfToSchemaEntity
         ShapeHatch = New CBlocDXF(6)
         nbpoint = ""
         Bufferstring = ""
-        Dim encoreVal As Boolean = False
-        Dim BulgeVal As Double = 0
         CLigne = ""
 
         Dim typex As Short = 0
@@ -830,10 +813,8 @@ Public Class convertDxfToSchemaEntity
                     Case " 10"
                         If un > UBound(Segment) Then ReDim Preserve Segment(un)
                         Segment(un).X = CLigne
-                        deux += 1
                     Case " 20"
                         Segment(un).Y = CLigne
-                        deux += 1
                         If un = 2 Then
                             If controleCalque(Bufferstring) Then
                                 ShapeHatch = New CBlocDXF(6)
@@ -915,7 +896,7 @@ Public Class convertDxfToSchemaEntity
     Public Sub trouveHACHURES()
 
         BaseHatchs = New CHatchs
-        Dim un, deux As Integer
+        Dim un As Integer
         Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
@@ -925,8 +906,6 @@ Public Class convertDxfToSchemaEntity
         ShapeHatchs = New CHatch
         nbpoint = ""
         Bufferstring = ""
-        Dim encoreVal As Boolean = False
-        Dim BulgeVal As Double = 0
         CLigne = ""
 
         Dim typex As Short = 0
@@ -953,10 +932,8 @@ Public Class convertDxfToSchemaEntity
                     Case " 10"
                         If un > UBound(Segment) Then ReDim Preserve Segment(un)
                         Segment(un).X = CLigne
-                        deux += 1
                     Case " 20"
                         Segment(un).Y = CLigne
-                        deux += 1
                         ' The first point of a run only starts it; edges begin at the second
                         ' point.
                         If un > 0 Then
@@ -1081,9 +1058,8 @@ Public Class convertDxfToSchemaEntity
         stockvar(3) = -1 : stockvar(4) = -1
         stockvar(5) = -1 : stockvar(6) = -1
         Dim un As Integer
-        Dim deux, compteur3 As Integer
+        Dim compteur3 As Integer
         Dim NumCalque As String
-        Dim Bufferstring As String
         Dim CLigneOLD As String
         Dim CLigne As String
         Dim ShapeLigne As CBlocDXF
@@ -1092,7 +1068,6 @@ Public Class convertDxfToSchemaEntity
         Dim Couleur As String
         nbpoint = ""
         NumCalque = ""
-        Bufferstring = ""
         CLigneOLD = ""
         Dim typex As Short = 0
         While un < Lcount - 1
@@ -1106,10 +1081,8 @@ Public Class convertDxfToSchemaEntity
                         NumCalque = CLigne.ToUpper
                     Case " 10"
                         stockvar(3) = CLigne
-                        deux += 1
                     Case " 20"
                         stockvar(4) = CLigne
-                        deux += 1
                         If compteur3 = 1 Then
                             stockvar(5) = point.X
                             stockvar(6) = point.Y

@@ -299,7 +299,6 @@ Module functionGeo
         Dim dy As Single
         Dim midX As Single
         Dim midY As Single
-        Dim l As New ArrayList
 
         dx = xe - xs
         dy = ye - ys
@@ -319,8 +318,6 @@ Module functionGeo
 
         b = bulge / System.Math.Abs(bulge)
         Dim angleCorde As Object
-        Dim angleTotale As Double
-        angleTotale = 4 * System.Math.Atan(bulge)
 
         ' s collects the case letters: A or B for a non-vertical or vertical chord, C for dx > 0,
         ' D for a horizontal chord, 1 or 2 for the centre right of the end point or not, 3 or 4

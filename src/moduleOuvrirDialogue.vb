@@ -2,12 +2,10 @@ Module moduleOuvrirDialogue
     Function ouvrirPlan(ByVal Pth As String, ByVal frm As FormP) As CBlocs
 
         Dim xmlr As Xml.XmlNodeList
-        Dim i As Integer
         Dim n As Xml.XmlNode
         Dim n2 As Xml.XmlNode
         Dim Blocs As CBlocs
         Dim cc As Cbloc
-        Dim r As New RectangleF
         Dim xmldoc As New Xml.XmlDocument
         ' No external DTD or entity is fetched while the file is parsed.
         xmldoc.XmlResolver = Nothing
@@ -20,9 +18,7 @@ Module moduleOuvrirDialogue
         Blocs = New CBlocs()
         ' This object exists so that a field appearing before any id does not hit Nothing.
         cc = New Cbloc(1)
-        r = New RectangleF()
 
-        i = -1
         xmlr = xmldoc.DocumentElement.GetElementsByTagName("infos")
         For Each n In xmlr
             For Each n2 In n.ChildNodes
