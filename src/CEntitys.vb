@@ -752,7 +752,6 @@ Public Class CEntitys
     Public Sub EntityClickDownBySelection(ByVal S1 As PointF, ByVal S2 As PointF)
         Dim i As Integer
         Dim t As CEntity
-        Dim ok As Boolean = False
         For i = 0 To _Entitys.Count - 1
 
             t = CType(_Entitys.Item(i), CEntity)
