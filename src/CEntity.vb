@@ -100,7 +100,7 @@ Public Class CEntity
     ''' same ID.
     ''' </summary>
     Sub affecteID()
-        Me._ID = Me.returnType & "_" & sp(Me._X) & "_" & sp(Me._Y) & "_" & sp(Me._X1) & "_" & sp(Me._Y1) & "_" & sp(Me._RAYON)
+        Me._ID = Me.returnType & "_" & partieID(Me._X) & "_" & partieID(Me._Y) & "_" & partieID(Me._X1) & "_" & partieID(Me._Y1) & "_" & partieID(Me._RAYON)
     End Sub
 
     Function returnType() As String
@@ -179,7 +179,7 @@ Public Class CEntity
     ''' Rounds to 3 decimals and turns a decimal comma into "_" so the number can sit inside an ID.
     ''' Cultures that use a period keep the period.
     ''' </summary>
-    Function sp(ByVal s As Single) As String
+    Function partieID(ByVal s As Single) As String
 
         Return (Math.Round(s, 3)).ToString.Replace(",", "_")
 

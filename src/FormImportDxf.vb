@@ -2,41 +2,41 @@ Imports System.IO
 
 Public Class FormImportDxf
     Dim chemindxf As String = ""
-    Dim s As convertDxfToSchemaEntity
+    Dim lecteurDXF As convertDxfToSchemaEntity
     Dim schemaObjets As CEntitys
     Public Sub loadDXF(ByVal pathdxf As String)
         ' Works on a copy in the decompress folder, and chemindxf points to that copy.
         copieFileExecute(pathdxf, UserFolder & "\decompress\" & nomFichier(pathdxf))
-        s = New convertDxfToSchemaEntity
+        lecteurDXF = New convertDxfToSchemaEntity
         schemaObjets = New CEntitys
         Cursor = Cursors.WaitCursor
         Refresh()
         chemindxf = UserFolder & "\decompress\" & nomFichier(pathdxf)
         ProgressBar1.Maximum = 100
         ProgressBar1.Value = 25 : ProgressBar1.Refresh()
-        s.chargeFichier(chemindxf)
+        lecteurDXF.chargeFichier(chemindxf)
         ProgressBar1.Value = 30 : ProgressBar1.Refresh()
-        s.trouveCalques(ListeCalques)
+        lecteurDXF.trouveCalques(ListeCalques)
         ProgressBar1.Value = 35 : ProgressBar1.Refresh()
         ListeDesBlocks()
         Cursor = Cursors.Default
     End Sub
     Private Sub FormImportDxf_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        s = New convertDxfToSchemaEntity
-        s.FImportDXF = Me
+        lecteurDXF = New convertDxfToSchemaEntity
+        lecteurDXF.FImportDXF = Me
         ' schemaObjets is created again only when a file is loaded, so each import click adds to
         ' the objects from earlier clicks.
         schemaObjets = New CEntitys
     End Sub
     Private Sub ListeDesBlocks()
-        s.chargeElementsForBlock()
+        lecteurDXF.chargeElementsForBlock()
 
         Dim blocsTrouves As String = ""
         Dim compexx As Integer = 0
 
-        ProgressBar1.Maximum = s.objetsDXF.Count()
-        For i As Integer = 0 To s.objetsDXF.Count - 1
-            Dim ligneCalque As CBlocDXF = s.objetsDXF.Item(i)
+        ProgressBar1.Maximum = lecteurDXF.objetsDXF.Count()
+        For i As Integer = 0 To lecteurDXF.objetsDXF.Count - 1
+            Dim ligneCalque As CBlocDXF = lecteurDXF.objetsDXF.Item(i)
             ' Names are stored wrapped in ";" so that one block name cannot match inside a longer
             ' one.
             If ligneCalque.Block <> "" And blocsTrouves.IndexOf(";" & ligneCalque.Block & ";") = -1 Then
@@ -49,7 +49,7 @@ Public Class FormImportDxf
 
             End If
         Next
-        ProgressBar1.Value = s.objetsDXF.Count()
+        ProgressBar1.Value = lecteurDXF.objetsDXF.Count()
     End Sub
 
     Private Sub BtnImportCalque_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnImportCalque.Click
@@ -83,14 +83,14 @@ Public Class FormImportDxf
         If i <> -1 Then
             ProgressBar1.Maximum = 5000
             ProgressBar1.Value = 0 : ProgressBar1.Refresh()
-            ' loadDXF replaces s with a new instance without setting FImportDXF, so it is set
+            ' loadDXF replaces lecteurDXF with a new instance without setting FImportDXF, so it is set
             ' again here before loading elements.
-            s.FImportDXF = Me
-            s.changeNumCalque(i)
-            s.chargeElements()
+            lecteurDXF.FImportDXF = Me
+            lecteurDXF.changeNumCalque(i)
+            lecteurDXF.chargeElements()
             ProgressBar1.Value = 0 : ProgressBar1.Refresh()
-            For j As Integer = 0 To s.objetsDXF.Count - 1
-                ligneCalque = s.objetsDXF.Item(j)
+            For j As Integer = 0 To lecteurDXF.objetsDXF.Count - 1
+                ligneCalque = lecteurDXF.objetsDXF.Item(j)
                 ' le test suivant  ligneCalque.Block evite l'import des blocks
                 If ligneCalque.Block = "" Then
                     Dim ajouteObjet As Boolean = True
