@@ -24,14 +24,14 @@ Module moduleOuvrirDialogue
             For Each n2 In n.ChildNodes
                 If n2.LocalName = "originex" Then
                     ' CInt rounds away any fraction that was saved with the origin.
-                    frm.origine.X = CInt(Val(n2.InnerText.Replace(",", ".")))
+                    frm.origine.X = CInt(trouveval(n2.InnerText))
                 End If
                 If n2.LocalName = "originey" Then
-                    frm.origine.Y = CInt(Val(n2.InnerText.Replace(",", ".")))
+                    frm.origine.Y = CInt(trouveval(n2.InnerText))
                 End If
                 If n2.LocalName = "zoom" Then
                     ' The comma is swapped for a dot so a zoom saved as "1,5" reads back as 1.5.
-                    frm.zoom = CSng(Val(n2.InnerText.Replace(",", ".")))
+                    frm.zoom = trouveval(n2.InnerText)
                 End If
                 If n2.LocalName = "backgroundcolor" Then
                     frm.backgroundcolor = Color.FromArgb(CInt(n2.InnerText))
@@ -51,16 +51,16 @@ Module moduleOuvrirDialogue
                     cc.TypeGeo = CInt(n2.InnerText)
                 End If
                 If n2.LocalName = "x" Then
-                    cc.X = CSng(Val(n2.InnerText.Replace(",", ".")))
+                    cc.X = trouveval(n2.InnerText)
                 End If
                 If n2.LocalName = "y" Then
-                    cc.Y = CSng(Val(n2.InnerText.Replace(",", ".")))
+                    cc.Y = trouveval(n2.InnerText)
                 End If
                 If n2.LocalName = "w" Then
-                    cc.Width = CSng(Val(n2.InnerText.Replace(",", ".")))
+                    cc.Width = trouveval(n2.InnerText)
                 End If
                 If n2.LocalName = "h" Then
-                    cc.Height = CSng(Val(n2.InnerText.Replace(",", ".")))
+                    cc.Height = trouveval(n2.InnerText)
                 End If
                 If n2.LocalName = "texte" Then
                     cc.texte = n2.InnerText
